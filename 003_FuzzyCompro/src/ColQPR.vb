@@ -1,0 +1,40 @@
+''' <summary>
+''' Typed ArrayList of CQPR. Add accepts only CQPR, so the cast in Item cannot fail.
+''' </summary>
+<Serializable()> _
+Public Class ColQPR
+    Implements IEnumerable
+
+    Private m_col As New ArrayList
+
+   Public Sub Add(ByVal cn As CQPR)
+        m_col.Add(cn)
+    End Sub
+
+    ''' <summary>
+    ''' Later items move down one index. An out-of-range index throws.
+    ''' </summary>
+    Public Sub Remove(ByVal index As Integer)
+        m_col.RemoveAt(index)
+    End Sub
+
+    Public ReadOnly Property Count() As Integer
+        Get
+            Return m_col.Count
+        End Get
+    End Property
+
+    Public Sub RemoveAll()
+        m_col.Clear()
+    End Sub
+
+    Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
+        Return m_col.GetEnumerator
+    End Function
+
+    Default Public ReadOnly Property Item(ByVal index As Integer) As CQPR
+        Get
+            Return CType(m_col(index), CQPR)
+        End Get
+    End Property
+End Class

@@ -20,6 +20,14 @@
         m_SinValM = mSinValM
         m_SinValA = mSinValA
     End Sub
+    Public Sub New(ByVal mStrVal As String)
+        m_StrVal = mStrVal
+    End Sub
+    Public Sub New(ByVal mStrVal As String, ByVal mSinVal As Double, ByVal mIntVal As Integer)
+        m_StrVal = mStrVal
+        m_SinVal = mSinVal
+        m_IntVal = mIntVal
+    End Sub
     Property StrVal() As String
         Get
             Return m_StrVal

@@ -592,6 +592,27 @@ Public Class FFuzzyEdit
 
     End Sub
 
+    ''' <summary>
+    ''' Draws the points (x, membership 0 to 1) as a line over pic, scaled to its size, with the
+    ''' x range written under it. Refresh on pic clears it.
+    ''' </summary>
+    Private Sub DrawFuzzyMem(ByVal pts As ColFPoint)
+        Dim xmin As Single = pts(0).xx, xmax As Single = pts(pts.Count - 1).xx
+        If xmax <= xmin Then xmax = xmin + 1
+        pic.Refresh()
+        Dim g As Graphics = pic.CreateGraphics()
+        Dim area As New Rectangle(6, 6, pic.ClientSize.Width - 12, pic.ClientSize.Height - 24)
+        g.DrawLine(Pens.Gray, area.Left, area.Bottom, area.Right, area.Bottom)
+        Dim line(pts.Count - 1) As PointF
+        For i As Integer = 0 To pts.Count - 1
+            line(i) = New PointF(area.Left + (pts(i).xx - xmin) / (xmax - xmin) * area.Width, area.Bottom - pts(i).yy * area.Height)
+        Next
+        g.DrawLines(Pens.Blue, line)
+        g.DrawString(CStr(xmin), Font, Brushes.Black, area.Left, area.Bottom + 2)
+        g.DrawString(CStr(xmax), Font, Brushes.Black, area.Right - g.MeasureString(CStr(xmax), Font).Width, area.Bottom + 2)
+        g.Dispose()
+    End Sub
+
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
         Dim res As MsgBoxResult

@@ -1,0 +1,165 @@
+Imports System.Reflection
+Imports System.Runtime.ExceptionServices
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Drives a program as a user does: starts it through its own Sub Main, runs a test's steps in its
+''' message loop once the main window shows, and answers the message boxes and dialogs that open
+''' meanwhile. The steps end by closing the main window, answering "No" to each "Save the data?".
+''' </summary>
+Public Module UI
+    ''' <summary>
+    ''' The text of every message box shown during the run, in order.
+    ''' </summary>
+    Public Messages As New List(Of String)
+    Private replies As New Queue(Of Object)
+    Private handled As New List(Of Form)
+    Private WithEvents clock As Timer
+    Private steps As Action(Of Form)
+    Private mainType As Type
+    Private mainForm As Form
+    Private failure As Exception
+    Private deadline As DateTime
+
+    Public Sub Run(ByVal program As Type, ByVal testSteps As Action(Of Form))
+        Messages.Clear() : replies.Clear() : handled.Clear()
+        steps = testSteps : mainType = program : mainForm = Nothing : failure = Nothing
+        deadline = DateTime.Now.AddSeconds(90)
+        clock = New Timer()
+        clock.Interval = 50
+        clock.Start()
+        program.Assembly.EntryPoint.Invoke(Nothing, Nothing)
+        clock.Stop()
+        clock.Dispose()
+        If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
+
+    ''' <summary>
+    ''' Queues the answers to the next windows that open, in order: the text of the button to click,
+    ''' or an action on the window. A window with no answer queued gets "No", "Cancel" or "OK".
+    ''' </summary>
+    Public Sub Reply(ByVal ParamArray answers() As Object)
+        For Each a As Object In answers
+            replies.Enqueue(a)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' An answer for a file dialog: types the path as the file name and confirms.
+    ''' </summary>
+    Public Function FileName(ByVal path As String) As Action(Of Form)
+        Return Sub(f As Form)
+                   For Each c As Control In AllControls(f)
+                       If TypeOf c Is ComboBox AndAlso c.Visible AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = path
+                   Next
+                   ClickButton(f, "Open", "Save")
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' Clicks the menu item at the path of texts, as in Click(data, "Computation", "Do Rank").
+    ''' </summary>
+    Public Sub Click(ByVal f As Form, ByVal ParamArray path() As String)
+        Dim items As Menu = f.Menu
+        For Each text As String In path
+            Dim found As MenuItem = Nothing
+            For Each m As MenuItem In items.MenuItems
+                If m.Text = text Then found = m
+            Next
+            If found Is Nothing Then Throw New ArgumentException("no menu item " & text)
+            items = found
+        Next
+        CType(items, MenuItem).PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' The first grid on the form.
+    ''' </summary>
+    Public Function Grid(ByVal f As Control) As C1.Win.C1FlexGrid.C1FlexGrid
+        For Each c As Control In AllControls(f)
+            If TypeOf c Is C1.Win.C1FlexGrid.C1FlexGrid Then Return CType(c, C1.Win.C1FlexGrid.C1FlexGrid)
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The grid's cells from row r, column c on, as text: a tab between cells, a line per row.
+    ''' </summary>
+    Public Function Cells(ByVal f As Control, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer) As String
+        Dim g As C1.Win.C1FlexGrid.C1FlexGrid = Grid(f)
+        g.Select(r1, c1, r2, c2, False)
+        Return g.Clip
+    End Function
+
+    Public Function AllControls(ByVal parent As Control) As List(Of Control)
+        Dim all As New List(Of Control)
+        For Each c As Control In parent.Controls
+            all.Add(c)
+            all.AddRange(AllControls(c))
+        Next
+        Return all
+    End Function
+
+    Public Sub ClickButton(ByVal f As Control, ByVal ParamArray texts() As String)
+        For Each c As Control In AllControls(f)
+            If TypeOf c Is Button AndAlso c.Visible AndAlso Array.IndexOf(texts, c.Text.Replace("&", "")) >= 0 Then
+                CType(c, Button).PerformClick()
+                Exit Sub
+            End If
+        Next
+        Throw New InvalidOperationException("no button " & String.Join("/", texts) & " on " & f.Text)
+    End Sub
+
+    Private Sub clock_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles clock.Tick
+        Dim open As New List(Of Form)
+        For Each f As Form In Application.OpenForms
+            open.Add(f)
+        Next
+        For Each f As Form In open
+            If f.GetType() Is mainType Then
+                If mainForm Is Nothing AndAlso f.Visible Then
+                    mainForm = f
+                    f.BeginInvoke(New MethodInvoker(AddressOf RunSteps))
+                End If
+            ElseIf f.Modal AndAlso f.Visible AndAlso Not handled.Contains(f) Then
+                handled.Add(f)
+                Dim answer As Object = If(replies.Count > 0, replies.Dequeue(), Nothing)
+                Dim target As Form = f
+                f.BeginInvoke(New MethodInvoker(Sub() Respond(target, answer)))
+            End If
+        Next
+        If DateTime.Now > deadline AndAlso failure Is Nothing Then
+            failure = New TimeoutException("the steps did not end; open: " & String.Join(", ", open.ConvertAll(Function(f) f.Text)))
+            For Each f As Form In open
+                f.Close()
+            Next
+        End If
+    End Sub
+
+    Private Sub Respond(ByVal f As Form, ByVal answer As Object)
+        Try
+            Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            If text IsNot Nothing Then Messages.Add(CStr(text.GetValue(f)))
+            If TypeOf answer Is [Delegate] Then
+                CType(answer, [Delegate]).DynamicInvoke(f)
+            ElseIf answer IsNot Nothing Then
+                ClickButton(f, CStr(answer))
+            Else
+                ClickButton(f, "No", "Cancel", "OK")
+            End If
+        Catch ex As Exception
+            If failure Is Nothing Then failure = ex
+            f.Close()
+        End Try
+    End Sub
+
+    Private Sub RunSteps()
+        Try
+            steps(mainForm)
+        Catch ex As Exception
+            If failure Is Nothing Then failure = ex
+        End Try
+        mainForm.Close()
+    End Sub
+End Module

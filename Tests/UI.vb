@@ -36,6 +36,37 @@ Public Module UI
     End Sub
 
     ''' <summary>
+    ''' Starts the program's .exe under Mono with one argument, as a user does, and returns the title
+    ''' of its window whose title starts with prefix, as the display shows it once it has settled.
+    ''' </summary>
+    Public Function StartTitle(ByVal program As Type, ByVal argument As String, ByVal prefix As String) As String
+        Dim q As String = ControlChars.Quote
+        Dim before As String = XWinInfo("-root -tree")
+        Dim p As Process = Process.Start(New ProcessStartInfo("mono", q & New Uri(program.Assembly.CodeBase).LocalPath & q & " " & q & argument & q) With {.UseShellExecute = False})
+        Try
+            Dim title As String = Nothing
+            For i As Integer = 1 To 50
+                Threading.Thread.Sleep(If(title Is Nothing, 300, 1500))
+                For Each line As String In XWinInfo("-root -tree").Split(ControlChars.Lf)
+                    Dim at As Integer = line.IndexOf(q & prefix)
+                    If at >= 0 AndAlso Not before.Contains(line.Trim().Split(" "c)(0) & " ") Then
+                        If title IsNot Nothing Then Return line.Substring(at + 1, line.IndexOf(q, at + 1) - at - 1)
+                        title = prefix
+                    End If
+                Next
+            Next
+            Return title
+        Finally
+            If Not p.HasExited Then p.Kill()
+        End Try
+    End Function
+
+    Private Function XWinInfo(ByVal args As String) As String
+        Dim info As Process = Process.Start(New ProcessStartInfo("xwininfo", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Return info.StandardOutput.ReadToEnd()
+    End Function
+
+    ''' <summary>
     ''' Queues the answers to the next windows that open, in order: the text of the button to click,
     ''' or an action on the window. A window with no answer queued gets "No", "Cancel" or "OK".
     ''' </summary>
@@ -92,6 +123,24 @@ Public Module UI
         Return g.Clip
     End Function
 
+    ''' <summary>
+    ''' Presses a key on the control, as its keyboard handling receives it.
+    ''' </summary>
+    Public Sub Key(ByVal c As Control, ByVal k As Keys)
+        c.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(k)})
+    End Sub
+
+    ''' <summary>
+    ''' Edits a grid cell as the user does: F2 on the cell, the text typed, Enter.
+    ''' </summary>
+    Public Sub Edit(ByVal f As Control, ByVal row As Integer, ByVal col As Integer, ByVal text As String)
+        Dim g As C1.Win.C1FlexGrid.C1FlexGrid = Grid(f)
+        g.Select(row, col)
+        Key(g, Keys.F2)
+        g.Editor.Text = text
+        Key(g.Editor, Keys.Enter)
+    End Sub
+
     Public Function AllControls(ByVal parent As Control) As List(Of Control)
         Dim all As New List(Of Control)
         For Each c As Control In parent.Controls
@@ -101,12 +150,17 @@ Public Module UI
         Return all
     End Function
 
+    ''' <summary>
+    ''' Clicks the first of the buttons named that the window holds.
+    ''' </summary>
     Public Sub ClickButton(ByVal f As Control, ByVal ParamArray texts() As String)
-        For Each c As Control In AllControls(f)
-            If TypeOf c Is Button AndAlso c.Visible AndAlso Array.IndexOf(texts, c.Text.Replace("&", "")) >= 0 Then
-                CType(c, Button).PerformClick()
-                Exit Sub
-            End If
+        For Each text As String In texts
+            For Each c As Control In AllControls(f)
+                If TypeOf c Is Button AndAlso c.Visible AndAlso c.Text.Replace("&", "") = text Then
+                    CType(c, Button).PerformClick()
+                    Exit Sub
+                End If
+            Next
         Next
         Throw New InvalidOperationException("no button " & String.Join("/", texts) & " on " & f.Text)
     End Sub

@@ -1001,7 +1001,7 @@ L0:
         nn_slv = j
         For k = 0 To ntcp_cn - 1
             If Me.cp.CNS(k).InEq = ">=" Then
-                tbasecol.Add(New SimplexA.CBase("slv_" + (k + 1).ToString))
+                tbasecol.Add(New SimplexA.CBase("afv_" + (k + 1).ToString))
             ElseIf Me.cp.CNS(k).InEq = "=" Then
                 tbasecol.Add(New SimplexA.CBase("afv_" + (k + 1).ToString))
             End If

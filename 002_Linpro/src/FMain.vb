@@ -128,7 +128,7 @@ err_in_func:
         Dim i, j, cols_count, noc As Integer
         Dim cols_count_obj As Object
         Dim total_rows As Integer = pp 'contains the number of rows that is present in the imported data file
-        If total_rows < 5 Then
+        If total_rows < 4 Then
             msgstr = "Insufficient number of data rows from the import file." & vbCrLf & "Minimum requirement of rows: objective, decision variable names, objective function coefficients and, at least one constraint."
             Exit Sub
         End If

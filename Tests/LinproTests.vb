@@ -7,12 +7,8 @@ Public Class LinproTests
     ' MINIMIZE 2x + 3y with x + y >= 4, x + 3y >= 6: x = 3, y = 1, objective 9.
     Private Shared ReadOnly MinExample() As String = {"MINIMIZE,,,", "x,y,,", "2,3,,", "1,1,>=,4", "1,3,>=,6"}
 
-    Private Shared Function Temp(ByVal ext As String) As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ext)
-    End Function
-
     Private Shared Function Import(ByVal main As Form, ByVal ParamArray lines() As String) As FGrid
-        Dim csv As String = Temp(".csv")
+        Dim csv As String = UI.Temp(".csv")
         File.WriteAllLines(csv, lines)
         UI.Reply(UI.FileName(csv))
         UI.Click(main, "File", "New", "Data Import")
@@ -23,13 +19,6 @@ Public Class LinproTests
         Dim data As FGrid = Import(main, lines)
         UI.Click(data, "Computation", "Do Optimization")
         Return data
-    End Function
-
-    Private Shared Function Child(Of T As Form)(ByVal main As Form) As T
-        For Each f As Form In main.MdiChildren
-            If TypeOf f Is T Then Return CType(f, T)
-        Next
-        Return Nothing
     End Function
 
     Private Shared Function MenuTexts(ByVal items As Menu) As String
@@ -50,7 +39,7 @@ Public Class LinproTests
 
     <Fact>
     Public Sub Start_WithAFile_OpensItInADataWindow_AndWithAMissingOneShowsTheMainWindowOnly()
-        Dim file As String = Temp(".linpro")
+        Dim file As String = UI.Temp(".linpro")
         UI.Run(GetType(FMain), Sub(main)
                                    Dim data As FGrid = Import(main, Example)
                                    UI.Reply(UI.FileName(file))
@@ -115,7 +104,7 @@ Public Class LinproTests
 
     <Fact>
     Public Sub SaveDataAs_ThenOpen_GivesTheSameGrid_AndASecondOpenIsRefused()
-        Dim file As String = Temp(".linpro")
+        Dim file As String = UI.Temp(".linpro")
         UI.Run(GetType(FMain), Sub(main)
                                    Dim data As FGrid = Solve(main, Example)
                                    Dim before As String = UI.Cells(data, 0, 0, 12, 4)
@@ -136,7 +125,7 @@ Public Class LinproTests
 
     <Fact>
     Public Sub ClosingAChangedWindow_AsksToSave_AndCancelKeepsItOpen()
-        Dim file As String = Temp(".linpro")
+        Dim file As String = UI.Temp(".linpro")
         UI.Run(GetType(FMain), Sub(main)
                                    Dim data As FGrid = Import(main, Example)
                                    UI.Reply(UI.FileName(file))
@@ -273,7 +262,7 @@ Public Class LinproTests
         UI.Run(GetType(FMain), Sub(main)
                                    Dim data As FGrid = Solve(main, Example)
                                    UI.Click(data, "Computation", "View Tableau")
-                                   Dim view As Ftest = Child(Of Ftest)(main)
+                                   Dim view As Ftest = UI.Child(Of Ftest)(main)
                                    Dim bar As ToolBar = CType(view.Controls("ToolBar1"), ToolBar)
                                    Dim press As Action(Of String) = Sub(tip)
                                                                         For Each b As ToolBarButton In bar.Buttons
@@ -303,7 +292,7 @@ Public Class LinproTests
     Public Sub SensitivityReport_GivesReducedCostsRangesAndShadowPrices()
         UI.Run(GetType(FMain), Sub(main)
                                    UI.Click(Solve(main, Example), "Computation", "View Sensitivity Report")
-                                   Dim report As FSens = Child(Of FSens)(main)
+                                   Dim report As FSens = UI.Child(Of FSens)(main)
                                    Assert.Equal("x" & vbTab & "y", UI.Cells(report, 0, 1, 0, 2))
                                    Assert.Equal("0" & vbTab & "0", UI.Cells(report, 1, 1, 1, 2))
                                    Assert.Equal("3" & vbTab & "5", UI.Cells(report, 2, 1, 2, 2))
@@ -311,7 +300,7 @@ Public Class LinproTests
                                    Assert.Equal("4" & vbTab & "12" & vbTab & "18", UI.Cells(report, 8, 1, 8, 3))
                                    report.Close()
                                    UI.Click(Solve(main, MinExample), "Computation", "View Sensitivity Report")
-                                   report = Child(Of FSens)(main)
+                                   report = UI.Child(Of FSens)(main)
                                    Assert.Equal("1.5" & vbTab & "0.5", UI.Cells(report, 7, 1, 7, 2))
                                End Sub)
     End Sub

@@ -25,7 +25,7 @@ Public Module UI
     Public Sub Run(ByVal program As Type, ByVal testSteps As Action(Of Form))
         Messages.Clear() : replies.Clear() : handled.Clear()
         steps = testSteps : mainType = program : mainForm = Nothing : failure = Nothing
-        deadline = DateTime.Now.AddSeconds(90)
+        deadline = DateTime.Now.AddSeconds(40)
         clock = New Timer()
         clock.Interval = 50
         clock.Start()
@@ -68,7 +68,8 @@ Public Module UI
 
     ''' <summary>
     ''' Queues the answers to the next windows that open, in order: the text of the button to click,
-    ''' or an action on the window. A window with no answer queued gets "No", "Cancel" or "OK".
+    ''' or an action on the window. A window with no answer queued gets "No", "Cancel" or "OK", or
+    ''' once a step has failed "Yes", "Cancel" or "OK", so that the windows close.
     ''' </summary>
     Public Sub Reply(ByVal ParamArray answers() As Object)
         For Each a As Object In answers
@@ -141,6 +142,26 @@ Public Module UI
         Key(g.Editor, Keys.Enter)
     End Sub
 
+    ''' <summary>
+    ''' Clicks the "..." button of the cell being edited.
+    ''' </summary>
+    Public Sub ClickCellButton(ByVal f As Control)
+        For Each c As Control In Grid(f).Controls
+            If TypeOf c Is Button Then c.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
+        Next
+    End Sub
+
+    Public Function Temp(ByVal ext As String) As String
+        Return IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ext)
+    End Function
+
+    Public Function Child(Of T As Form)(ByVal main As Form) As T
+        For Each f As Form In main.MdiChildren
+            If TypeOf f Is T Then Return CType(f, T)
+        Next
+        Return Nothing
+    End Function
+
     Public Function AllControls(ByVal parent As Control) As List(Of Control)
         Dim all As New List(Of Control)
         For Each c As Control In parent.Controls
@@ -199,12 +220,14 @@ Public Module UI
                 CType(answer, [Delegate]).DynamicInvoke(f)
             ElseIf answer IsNot Nothing Then
                 ClickButton(f, CStr(answer))
-            Else
+            ElseIf failure Is Nothing Then
                 ClickButton(f, "No", "Cancel", "OK")
+            Else
+                ClickButton(f, "Yes", "Cancel", "OK")
             End If
         Catch ex As Exception
             If failure Is Nothing Then failure = ex
-            f.Close()
+            If f.Visible Then f.Close()
         End Try
     End Sub
 

@@ -152,7 +152,6 @@ Partial Class FFuzzyEdit
         '
         'btnOK
         '
-        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOK.Location = New System.Drawing.Point(248, 202)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(68, 20)

@@ -679,7 +679,7 @@ Public Class FFuzzyEdit
 
         ' Clearing isdirty first stops OnClosing from asking a second time.
         isdirty = False
-        Close()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
 
     End Sub

@@ -68,7 +68,7 @@ load_error:
         Dim rowct_init As Integer
 
         rowct_init = pp
-        If rowct_init < 6 Then
+        If rowct_init < 5 Then
             msgstr = "Insufficient number of data rows from the import file." & vbCrLf & _
                     "Minimum requirement: Criteria row, Weights row, 2 Alternatives rows, Parameter row and Weighted-parameter row."
             Exit Sub
@@ -99,7 +99,7 @@ load_error:
             End If
         Next
 
-        If ll_col < 3 Then
+        If ll_col < 2 Then
             msgstr = "Insufficient number of criteria names from the import file." & vbCrLf & _
             "Minimum requirement: 2 criteria. "
             Exit Sub

@@ -15,6 +15,8 @@ Public Class FViewDM
         MyBase.New()
         cmbAL = New System.Windows.Forms.ComboBox
         pic = New System.Windows.Forms.PictureBox
+        cmbAL.Name = "cmbAL"
+        pic.Name = "pic"
         cmbAL.DropDownStyle = ComboBoxStyle.DropDownList
         cmbAL.Dock = DockStyle.Top
         pic.BackColor = Color.White

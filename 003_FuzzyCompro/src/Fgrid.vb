@@ -438,7 +438,7 @@ Public Class FGrid
                     cp.CR(e.Col - 1).StrVal = grd.Editor.Text
                 ElseIf anr2.Contains(e.Row, e.Col) Then
                     cp.AL(e.Row - 3).ALName = grd.Editor.Text
-                    grd(9 + nn_al + e.Row - 3, 0) = grd.Editor.Text
+                    grd(7 + nn_al + e.Row - 3, 0) = grd.Editor.Text
                 End If
                 grd.Update()
             Else

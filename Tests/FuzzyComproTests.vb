@@ -266,6 +266,40 @@ Public Class FuzzyComproTests
     End Sub
 
     <Fact>
+    Public Sub PrintPreview_ShowsALongGridOverSeveralPages()
+        Dim rows As New List(Of String)(Example)
+        For i As Integer = 1 To 60
+            rows.Insert(2, "Alt" & i & ",1,2,3")
+        Next
+        UI.Run(GetType(FMain), Sub(main)
+                                   Dim data As FGrid = Import(main, rows.ToArray())
+                                   Dim pages() As Image = Nothing
+                                   UI.Reply(Sub(f) pages = UI.PreviewPages(f))
+                                   UI.Click(data, "File", "Print Preview")
+                                   Assert.Equal(3, pages.Length)
+                                   Assert.True(UI.Ink(pages(2)).Height < UI.Ink(pages(1)).Height)
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Print_AsksForThePageSetup_ThenSendsTheGridToThePrinter()
+        Dim start As DateTime = DateTime.Now
+        UI.Run(GetType(FMain), Sub(main)
+                                   Dim data As FGrid = Import(main, Example)
+                                   UI.Reply(UI.Landscape("10"))
+                                   UI.Click(data, "File", "Print")
+                               End Sub)
+        Dim box() As String = Text.RegularExpressions.Regex.Match(File.ReadAllText(UI.PrintedPdf(start), Text.Encoding.GetEncoding(28591)), "MediaBox \[([^\]]*)\]").Groups(1).Value.Split(" "c)
+        Assert.True(CDbl(box(2)) > CDbl(box(3)), "landscape page")
+    End Sub
+
+    <Fact>
+    Public Sub HelpMenu_OpensTheHelpFileInTheViewerOnItsOverview()
+        Dim shown As String = UI.HelpShown(Sub() UI.Run(GetType(FMain), Sub(main) UI.Click(main, "Help", "FUZZY COMPRO Help")))
+        Assert.EndsWith("/FuzzyComproHelp.chm::/fcp_overview.htm", shown)
+    End Sub
+
+    <Fact>
     Public Sub WindowsMenuExitAndAbout()
         UI.Run(GetType(FMain), Sub(main)
                                    Dim name As String = Nothing

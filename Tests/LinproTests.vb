@@ -306,6 +306,36 @@ Public Class LinproTests
     End Sub
 
     <Fact>
+    Public Sub PageSetupThenPrintPreview_ShowsTheGridOnPagesWithTheChosenSettings()
+        UI.Run(GetType(FMain), Sub(main)
+                                   Dim data As FGrid = Solve(main, Example)
+                                   Dim pages() As Image = Nothing
+                                   UI.Reply(Sub(f) pages = UI.PreviewPages(f))
+                                   UI.Click(data, "File", "Print Preview")
+                                   Dim portrait As Rectangle = UI.Ink(pages(0))
+                                   UI.Reply(UI.Landscape("50"))
+                                   UI.Click(data, "File", "Page Setup")
+                                   UI.Reply(Sub(f) pages = UI.PreviewPages(f))
+                                   UI.Click(data, "File", "Print Preview")
+                                   Dim landscape As Rectangle = UI.Ink(pages(0))
+                                   Assert.Single(pages)
+                                   Assert.True(portrait.Width > portrait.Height AndAlso landscape.Height > landscape.Width, portrait.ToString() & landscape.ToString())
+                                   Assert.InRange(landscape.Top, 190, 200)
+                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Print_SendsTheGridToThePrinter()
+        Dim start As DateTime = DateTime.Now
+        UI.Run(GetType(FMain), Sub(main)
+                                   Dim data As FGrid = Solve(main, Example)
+                                   UI.Reply(Sub(f) UI.ClickButton(f, "Print", "OK"))
+                                   UI.Click(data, "File", "Print")
+                               End Sub)
+        Assert.NotNull(UI.PrintedPdf(start))
+    End Sub
+
+    <Fact>
     Public Sub WindowsMenu_ListsTheOpenWindows_AndExitClosesThemAskingToSave()
         UI.Run(GetType(FMain), Sub(main)
                                    Dim first As FGrid = Import(main, Example)
@@ -318,6 +348,12 @@ Public Class LinproTests
                                    Assert.Empty(main.MdiChildren)
                                    Assert.False(main.Visible)
                                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HelpMenu_OpensTheHelpFileInTheViewerOnItsOverview()
+        Dim shown As String = UI.HelpShown(Sub() UI.Run(GetType(FMain), Sub(main) UI.Click(main, "Help", "LINPRO Help")))
+        Assert.EndsWith("/LinproHelp.chm::/lp_overview.htm", shown)
     End Sub
 
     <Fact>

@@ -151,6 +151,92 @@ Public Module UI
         Next
     End Sub
 
+    ''' <summary>
+    ''' The pages that a print preview dialog shows, once it has made them; the dialog is closed.
+    ''' </summary>
+    Public Function PreviewPages(ByVal dialog As Form) As Image()
+        Dim preview As PrintPreviewControl = AllControls(dialog).OfType(Of PrintPreviewControl)().First()
+        Dim field As FieldInfo = GetType(PrintPreviewControl).GetField("page_infos", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For i As Integer = 1 To 100
+            Application.DoEvents()
+            Dim infos As Drawing.Printing.PreviewPageInfo() = CType(field.GetValue(preview), Drawing.Printing.PreviewPageInfo())
+            If infos IsNot Nothing Then
+                Dim pages() As Image = Array.ConvertAll(infos, Function(p) CType(New Bitmap(p.Image), Image))
+                dialog.Close()
+                Return pages
+            End If
+            Threading.Thread.Sleep(100)
+        Next
+        dialog.Close()
+        Return New Image() {}
+    End Function
+
+    ''' <summary>
+    ''' The rectangle that the dark pixels of a page take: the printed text and lines.
+    ''' </summary>
+    Public Function Ink(ByVal page As Image) As Rectangle
+        Dim box As Rectangle = Rectangle.Empty
+        Using bmp As New Bitmap(page)
+            For x As Integer = 0 To bmp.Width - 1
+                For y As Integer = 0 To bmp.Height - 1
+                    If bmp.GetPixel(x, y).GetBrightness() < 0.4 Then box = If(box.IsEmpty, New Rectangle(x, y, 1, 1), Rectangle.Union(box, New Rectangle(x, y, 1, 1)))
+                Next
+            Next
+        End Using
+        Return box
+    End Function
+
+    ''' <summary>
+    ''' Waits for the virtual PDF printer (CUPS-PDF) to write a whole file after the time given.
+    ''' </summary>
+    Public Function PrintedPdf(ByVal after As DateTime) As String
+        Dim folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        For i As Integer = 1 To 100
+            If IO.Directory.Exists(folder) Then
+                For Each pdf As String In IO.Directory.GetFiles(folder, "*.pdf")
+                    If IO.File.GetLastWriteTime(pdf) > after AndAlso IO.File.ReadAllText(pdf).TrimEnd().EndsWith("%%EOF") Then Return pdf
+                Next
+            End If
+            Threading.Thread.Sleep(200)
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' An answer for the page setup dialog: landscape pages with the left margin given, in the
+    ''' dialog's millimetres.
+    ''' </summary>
+    Public Function Landscape(ByVal leftMargin As String) As Action(Of Form)
+        Return Sub(f As Form)
+                   For Each c As Control In AllControls(f)
+                       If TypeOf c Is RadioButton AndAlso c.Text.Replace("&", "") = "Landscape" Then CType(c, RadioButton).Checked = True
+                   Next
+                   AllControls(f).OfType(Of TextBox)().OrderBy(Function(t) t.Top * 1000 + t.Left).First().Text = leftMargin
+                   ClickButton(f, "OK")
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' Runs the steps with a help viewer that notes what it is asked to show (MONO_HELP_VIEWER),
+    ''' and returns that argument.
+    ''' </summary>
+    Public Function HelpShown(ByVal steps As Action) As String
+        Dim viewer As String = Temp(".sh")
+        IO.File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "echo ""$1"" > " & viewer & ".txt" & vbLf)
+        Process.Start("chmod", "+x " & viewer).WaitForExit()
+        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", viewer)
+        Try
+            steps()
+        Finally
+            Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", Nothing)
+        End Try
+        For i As Integer = 1 To 50
+            If IO.File.Exists(viewer & ".txt") Then Return IO.File.ReadAllText(viewer & ".txt").Trim()
+            Threading.Thread.Sleep(100)
+        Next
+        Return Nothing
+    End Function
+
     Public Function Temp(ByVal ext As String) As String
         Return IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ext)
     End Function

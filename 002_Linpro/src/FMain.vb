@@ -265,7 +265,7 @@ err_in_func:
     End Sub
 
     Private Sub mnuHelpLinpro_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpLinpro.Click
-        Help.ShowHelp(Me, HelpProvider1.HelpNamespace, HelpNavigator.Topic, "lp_overview.htm")
+        Help.ShowHelp(Me, HelpProvider1.HelpNamespace, "lp_overview.htm")
     End Sub
 
     Private Sub mnuHelpAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpAbout.Click

@@ -339,7 +339,7 @@ load_error:
     End Sub
 
     Private Sub mnuHelpCompro_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpCompro.Click
-        Help.ShowHelp(Me, HelpProvider1.HelpNamespace, HelpNavigator.Topic, "fcp_overview.htm")
+        Help.ShowHelp(Me, HelpProvider1.HelpNamespace, "fcp_overview.htm")
     End Sub
 
 End Class

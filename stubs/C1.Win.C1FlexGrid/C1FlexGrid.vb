@@ -593,6 +593,8 @@ Public Class C1FlexGrid
     Public Sub PrintGrid(ByVal header As String, ByVal flags As PrintGridFlags)
         Dim doc As PrintDocument = m_printer.PrintDocument
         m_printer.Header = header
+        ' A preview leaves its own controller on the document, which a later preview or print would reuse.
+        doc.PrintController = New StandardPrintController()
         If (flags And PrintGridFlags.ShowPageSetupDialog) <> 0 Then
             Using dlg As New PageSetupDialog
                 dlg.Document = doc
@@ -622,10 +624,16 @@ Public Class C1FlexGrid
     Friend Sub PrintPage(ByVal e As PrintPageEventArgs, ByRef firstRow As Integer, ByRef firstCol As Integer, ByVal header As String)
         Dim b As Rectangle = e.MarginBounds
         Dim g As Graphics = e.Graphics
+        Dim surface As RectangleF = g.VisibleClipBounds
+        If e.PageSettings.Landscape AndAlso surface.Width < surface.Height Then
+            ' The page surface is portrait paper (Mono's preview): the landscape page goes on it turned.
+            g.TranslateTransform(surface.Width, 0)
+            g.RotateTransform(90)
+        End If
         Dim y As Single = b.Top
-        Using hf As New Font(Font, FontStyle.Bold)
-            g.DrawString(header, hf, Brushes.Black, b.Left, y)
-            y += hf.GetHeight(g) + 6
+        Using hf As New Font(Font, FontStyle.Bold), sf As New StringFormat(StringFormatFlags.NoWrap)
+            PrintText(g, header, hf, New RectangleF(b.Left, y, b.Width, 30), sf)
+            y += 20
         End Using
         Dim lastCol As Integer = firstCol
         Dim x As Integer = b.Left + m_cols(firstCol).Width
@@ -650,7 +658,7 @@ Public Class C1FlexGrid
                     g.DrawRectangle(Pens.Gray, rc.X, rc.Y, rc.Width, rc.Height)
                     Dim fnt As Font = Font
                     If st IsNot Nothing AndAlso st.Font IsNot Nothing Then fnt = st.Font
-                    g.DrawString(GetText(r, c), fnt, Brushes.Black, New RectangleF(rc.X + 2, rc.Y, rc.Width - 4, rc.Height), sf)
+                    PrintText(g, GetText(r, c), fnt, New RectangleF(rc.X + 2, rc.Y, rc.Width - 4, rc.Height), sf)
                     x += m_cols(c).Width
                 Next
                 y += h
@@ -663,6 +671,17 @@ Public Class C1FlexGrid
             firstCol = lastCol + 1
         End If
         e.HasMorePages = firstCol < ColCount
+    End Sub
+
+    ''' <summary>
+    ''' Prints text as outlines in hundredths of an inch: Mono's PDF printing puts DrawString text
+    ''' at another scale than the lines.
+    ''' </summary>
+    Private Sub PrintText(ByVal g As Graphics, ByVal text As String, ByVal fnt As Font, ByVal rc As RectangleF, ByVal sf As StringFormat)
+        Using path As New Drawing2D.GraphicsPath
+            path.AddString(text, fnt.FontFamily, CInt(fnt.Style), fnt.SizeInPoints * 100 / 72, rc, sf)
+            g.FillPath(Brushes.Black, path)
+        End Using
     End Sub
 #End Region
 

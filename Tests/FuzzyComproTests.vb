@@ -6,11 +6,7 @@ Public Class FuzzyComproTests
     Private Shared ReadOnly Example() As String = {",C1,C2,C3", ",1,1,1", "A,10,10,10", "B,5,5,5", "C,0,0,0", "2"}
 
     Private Shared Function Import(ByVal main As Form, ByVal ParamArray lines() As String) As FGrid
-        Dim csv As String = UI.Temp(".csv")
-        File.WriteAllLines(csv, lines)
-        UI.Reply(UI.FileName(csv))
-        UI.Click(main, "File", "New", "Data Import")
-        Return CType(main.ActiveMdiChild, FGrid)
+        Return CType(UI.Import(main, lines), FGrid)
     End Function
 
     Private Shared Function Rank(ByVal main As Form, ByVal ParamArray lines() As String) As FGrid

@@ -8,11 +8,7 @@ Public Class LinproTests
     Private Shared ReadOnly MinExample() As String = {"MINIMIZE,,,", "x,y,,", "2,3,,", "1,1,>=,4", "1,3,>=,6"}
 
     Private Shared Function Import(ByVal main As Form, ByVal ParamArray lines() As String) As FGrid
-        Dim csv As String = UI.Temp(".csv")
-        File.WriteAllLines(csv, lines)
-        UI.Reply(UI.FileName(csv))
-        UI.Click(main, "File", "New", "Data Import")
-        Return CType(main.ActiveMdiChild, FGrid)
+        Return CType(UI.Import(main, lines), FGrid)
     End Function
 
     Private Shared Function Solve(ByVal main As Form, ByVal ParamArray lines() As String) As FGrid

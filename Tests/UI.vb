@@ -237,6 +237,17 @@ Public Module UI
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' File > New > Data Import of a .csv file of these lines; returns the active data window.
+    ''' </summary>
+    Public Function Import(ByVal main As Form, ByVal lines() As String) As Form
+        Dim csv As String = Temp(".csv")
+        IO.File.WriteAllLines(csv, lines)
+        Reply(FileName(csv))
+        Click(main, "File", "New", "Data Import")
+        Return main.ActiveMdiChild
+    End Function
+
     Public Function Temp(ByVal ext As String) As String
         Return IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ext)
     End Function

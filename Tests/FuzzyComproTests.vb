@@ -101,6 +101,41 @@ Public Class FuzzyComproTests
     End Sub
 
     <Fact>
+    Public Sub DoRank_DefuzzifiesWithTheSameQ_InANewDataEditorWindow_AndAfterOne()
+        Dim q() As String = {",Cost,Quality", ",1,1", "A,10,10", "B,f(1;4;5;6;0),5", "C,0,0", "2"}
+        Dim file As String = UI.Temp(".fcompro")
+        UI.Run(GetType(FMain), Sub(main)
+                                   Dim imported As FGrid = Rank(main, q)
+                                   Assert.Equal("B" & vbTab & "7.075E-01 [2]", UI.Cells(imported, 11, 0, 11, 1))
+                                   UI.Reply(Sub(f)
+                                                CType(f.Controls("numCR"), NumericUpDown).Value = 2
+                                                CType(f.Controls("numAL"), NumericUpDown).Value = 3
+                                                UI.ClickButton(f, "OK")
+                                            End Sub)
+                                   UI.Click(main, "File", "New", "Data Editor")
+                                   Dim typed As FGrid = CType(main.ActiveMdiChild, FGrid)
+                                   For r As Integer = 1 To 4
+                                       Dim cells() As String = q(r).Split(","c)
+                                       For c As Integer = If(r = 1, 1, 0) To 2
+                                           UI.Edit(typed, If(r = 1, 1, r + 1), c, cells(c))
+                                       Next
+                                   Next
+                                   UI.Edit(typed, 7, 1, "2")
+                                   UI.Click(typed, "Computation", "Do Rank")
+                                   Assert.Equal("B" & vbTab & "7.075E-01 [2]", UI.Cells(typed, 11, 0, 11, 1))
+                                   imported.Activate()
+                                   UI.Click(imported, "Computation", "Do Rank")
+                                   Assert.Equal("B" & vbTab & "7.075E-01 [2]", UI.Cells(imported, 11, 0, 11, 1))
+                                   UI.Reply(UI.FileName(file))
+                                   UI.Click(typed, "File", "Save Data As")
+                                   UI.Reply(UI.FileName(file))
+                                   UI.Click(main, "File", "Open")
+                                   UI.Click(main.ActiveMdiChild, "Computation", "Do Rank")
+                                   Assert.Equal("B" & vbTab & "7.075E-01 [2]", UI.Cells(main.ActiveMdiChild, 11, 0, 11, 1))
+                               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SaveAndOpen_GiveTheSameGrid_AndClosingAChangedWindowAsksToSave()
         Dim file As String = UI.Temp(".fcompro")
         UI.Run(GetType(FMain), Sub(main)

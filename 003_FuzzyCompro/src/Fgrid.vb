@@ -206,6 +206,7 @@ Public Class FGrid
         ' cp is rebuilt from scratch, so any distance curves held in cp.Defuzz are lost; every
         ' result gets an empty ColFPoint.
         cp = New CFuzzyCompro
+        cp.qVal = MCompro.gQPar
         '' Filling Values from the grid into the FuzzyCompro Objects
         For i = 0 To nn_cr - 1
             If IsNumeric(grd(1, i + 1)) Then
@@ -257,6 +258,7 @@ Public Class FGrid
         ' nn_cr and nn_al must be set by the caller before this runs. The cell values are
         ' placeholders for the user to overwrite.
         cp = New CFuzzyCompro
+        cp.qVal = MCompro.gQPar
         '' Filling dummy values to the grid and the inner object with new names
         For i = 0 To nn_cr - 1
             cp.CR.Add(New CBase("CRT_" & (i + 1).ToString, MCompro.NullFM(0.99F), 0.99F, 0))

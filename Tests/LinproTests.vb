@@ -170,6 +170,8 @@ Public Class LinproTests
     Public Sub SelectAllCopyAndPaste_MoveTextThroughTheClipboard()
         UI.Run(GetType(FMain), Sub(main)
                                    Dim data As FGrid = Import(main, Example)
+                                   UI.Click(data, "Edit", "Copy Grid")
+                                   Assert.Equal("Objective", Clipboard.GetText())
                                    UI.Click(data, "Edit", "Select All")
                                    Dim g As C1.Win.C1FlexGrid.C1FlexGrid = UI.Grid(data)
                                    Assert.Equal(12, g.RowSel)

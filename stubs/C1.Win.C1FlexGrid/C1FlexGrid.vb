@@ -111,8 +111,8 @@ Public Class C1FlexGrid
         Next
         m_data = data
         m_cellStyle = styles
-        m_row = Math.Min(m_row, nrows - 1) : m_rowSel = Math.Min(m_rowSel, nrows - 1)
-        m_col = Math.Min(m_col, ncols - 1) : m_colSel = Math.Min(m_colSel, ncols - 1)
+        m_row = Math.Max(0, Math.Min(m_row, nrows - 1)) : m_rowSel = Math.Max(0, Math.Min(m_rowSel, nrows - 1))
+        m_col = Math.Max(0, Math.Min(m_col, ncols - 1)) : m_colSel = Math.Max(0, Math.Min(m_colSel, ncols - 1))
         UpdateExtent()
     End Sub
 

@@ -91,8 +91,20 @@ Public Class FuzzyComproTests
         UI.Run(GetType(FMain), Sub(main)
                                    Dim data As FGrid = Rank(main, Example)
                                    Assert.Equal(Lines("A" & vbTab & "0.000E+00 [1]", "B" & vbTab & "8.660E-01 [2]", "C" & vbTab & "1.732E+00 [3]"), UI.Cells(data, 10, 0, 12, 1))
+                                   UI.Edit(data, 3, 1, "7")
+                                   Assert.Equal("7", UI.Cells(data, 3, 1, 3, 1))
+                                   Assert.Equal(7.0F, data.cp.AL(0).CRV(0).SinVal)
                                    Dim fuzzy As FGrid = Rank(main, ",C1,C2,C3", ",f(1;0.5;1;1.5),1,1", "A,10,10,10", "B,f(2;4;5;6;7),5,5", "C,0,0,0", "2")
                                    Assert.Equal(New String() {"[1]", "[2]", "[3]"}, UI.Cells(fuzzy, 10, 1, 12, 1).Split(ControlChars.Lf).Select(Function(s) s.Trim().Substring(s.Trim().IndexOf("["))).ToArray())
+                                   ' Where the curve file cannot be written, the ranking is still shown.
+                                   Dim here As String = Environment.CurrentDirectory
+                                   Environment.CurrentDirectory = Directory.CreateDirectory(UI.Temp("")).FullName
+                                   Directory.CreateDirectory("c:\fcompro_output.txt")
+                                   Try
+                                       Assert.Equal("B" & vbTab & "8.660E-01 [2]", UI.Cells(Rank(main, Example), 11, 0, 11, 1))
+                                   Finally
+                                       Environment.CurrentDirectory = here
+                                   End Try
                                End Sub)
         Dim output() As String = File.ReadAllLines("c:\fcompro_output.txt")
         Assert.Equal("Fuzzy Membership Output", output(0))
@@ -158,6 +170,15 @@ Public Class FuzzyComproTests
                                    data.Close()
                                    Assert.Equal("Save the data?", UI.Messages(1))
                                    Assert.Same(data, main.ActiveMdiChild)
+                                   UI.Grid(data).Select(4, 0)
+                                   UI.Key(UI.Grid(data), Keys.F2)
+                                   UI.Grid(data).Editor.Text = "Beta"
+                                   UI.Reply("Yes", "Yes")
+                                   data.Close()
+                                   Assert.Equal("Data is being edited. End Edit?", UI.Messages(2))
+                                   UI.Reply(UI.FileName(file))
+                                   UI.Click(main, "File", "Open")
+                                   Assert.Equal(Lines("Alpha", "Beta"), UI.Cells(main.ActiveMdiChild, 3, 0, 4, 0))
                                End Sub)
     End Sub
 
@@ -210,6 +231,15 @@ Public Class FuzzyComproTests
                                    Assert.Equal("TriMF", reset)
                                    Assert.Equal("7", UI.Cells(data, 1, 1, 1, 1))
                                    Assert.Equal(7.0F, data.cp.CR(0).SinVal)
+                                   UI.Reply(Sub(f)
+                                                f.Controls("txtCrisp").Text = "-5"
+                                                UI.ClickButton(f, "OK")
+                                                If f.DialogResult = DialogResult.None Then UI.Reply("Yes") : f.Close()
+                                            End Sub)
+                                   UI.Grid(data).Select(3, 1)
+                                   UI.Key(UI.Grid(data), Keys.F2)
+                                   UI.ClickCellButton(data)
+                                   Assert.Equal("-5", UI.Cells(data, 3, 1, 3, 1))
                                End Sub)
     End Sub
 
@@ -234,7 +264,11 @@ Public Class FuzzyComproTests
     Public Sub InsertAndDelete_AddAndRemoveCriteriaAndAlternatives_WithTheirRefusals()
         UI.Run(GetType(FMain), Sub(main)
                                    Dim data As FGrid = Import(main, ",C1,C2", ",1,1", "A,1,1", "B,2,2", "2")
+                                   UI.Grid(data).Select(3, 1)
+                                   UI.Key(UI.Grid(data), Keys.F2)
+                                   UI.Grid(data).Editor.Text = "4"
                                    UI.Click(data, "Edit", "Insert", "New Criterion")
+                                   Assert.Equal("4", UI.Cells(data, 3, 1, 3, 1))
                                    UI.Click(data, "Edit", "Insert", "New Alternative")
                                    Assert.Equal(3, data.nn_cr)
                                    Assert.Equal(3, data.nn_al)

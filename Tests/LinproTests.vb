@@ -136,9 +136,16 @@ Public Class LinproTests
                                    data.Close()
                                    Assert.Equal("Save the data?", UI.Messages(0))
                                    Assert.Same(data, main.ActiveMdiChild)
-                                   UI.Reply("Yes")
+                                   UI.Grid(data).Select(2, 2)
+                                   UI.Key(UI.Grid(data), Keys.F2)
+                                   UI.Grid(data).Editor.Text = "6"
+                                   UI.Reply("Yes", "Yes")
                                    data.Close()
+                                   Assert.Equal("Data is being edited. End Edit?", UI.Messages(1))
                                    Assert.Empty(main.MdiChildren)
+                                   UI.Reply(UI.FileName(file))
+                                   UI.Click(main, "File", "Open")
+                                   Assert.Equal("4" & vbTab & "6", UI.Cells(main.ActiveMdiChild, 2, 1, 2, 2))
                                End Sub)
     End Sub
 
@@ -251,7 +258,10 @@ Public Class LinproTests
                                    Assert.Equal("UNBOUNDED SOLUTION", UI.Cells(Solve(main, "MAXIMIZE,,,", "x,y,,", "1,1,,", "1,-1,<=,1"), 8, 1, 8, 1))
                                    Assert.Equal("INFEASIBLE SOLUTION", UI.Cells(Solve(main, "MAXIMIZE,,,", "x,y,,", "1,1,,", "1,1,<=,2", "1,1,>=,5"), 10, 1, 10, 1))
                                    Assert.Equal("ALTERNATE SOLUTION", UI.Cells(Solve(main, "MAXIMIZE,,,", "x,y,,", "1,1,,", "1,1,<=,2"), 8, 1, 8, 1))
-                                   Assert.Equal(New String() {"UNIQUE SOLUTION", "UNBOUNDED SOLUTION", "INFEASIBLE SOLUTION", "ALTERNATE SOLUTION"}, UI.Messages.ToArray())
+                                   Dim zero As FGrid = Solve(main, "MINIMIZE,,,", "x,y,,", "2,3,,", "1,1,<=,4")
+                                   Assert.Equal("0" & vbTab & "0", UI.Cells(zero, 5, 1, 5, 2))
+                                   Assert.Equal("UNIQUE SOLUTION [1 ITER.]", UI.Cells(zero, 8, 1, 8, 1))
+                                   Assert.Equal(New String() {"UNIQUE SOLUTION", "UNBOUNDED SOLUTION", "INFEASIBLE SOLUTION", "ALTERNATE SOLUTION", "UNIQUE SOLUTION"}, UI.Messages.ToArray())
                                End Sub)
     End Sub
 

@@ -296,7 +296,7 @@ Public Class CTable
         m_rows = mRows
         m_zval = mZVal
         m_iterCount = mIterCount
-        m_resCode = "None"
+        m_resCode = mResCode
     End Sub
     Property VarNames() As ColNames
         Get

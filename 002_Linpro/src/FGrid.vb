@@ -77,7 +77,7 @@ Partial Public Class FGrid
         Dim ss, j, ir, ic As Integer
         If ((Me.grd.Editor) IsNot Nothing) Then
             If (Me.grd.Editor.Text <> Me.grd.Item(Me.grd.Row, Me.grd.Col)) Then
-                Me.grd.EndInit()
+                Me.grd.FinishEditing()
             End If
         End If
         'OBJECTIVE
@@ -147,8 +147,10 @@ Partial Public Class FGrid
         j = nr3.c2
 
         ' Every nonblank RHS that is not positive goes to ReshapeCNS: zero returns there
-        ' unchanged, negative flips the row. Grid row r maps to constraint r - 3. This runs before
-        ' GridToObject so the rebuild reads the flipped cells.
+        ' unchanged, negative flips the row. Grid row r maps to constraint r - 3. cp is first
+        ' brought up to the grid, as ReshapeCNS flips cp's coefficients, and the rebuild after it
+        ' reads the flipped cells.
+        Me.GridToObject()
         For r As Integer = ir To ss
             For c As Integer = ic To j
                 If CStr(Me.grd.Item(r, c)) <> "" Then
@@ -858,9 +860,12 @@ L0:
                     Exit For
                 End If
             Next
-            ' A constraint left with no coefficients is removed entirely.
-            If Me.cp.CNS(i).CNSCF.Count = 0 Then Me.cp.CNS.Remove(i)
-            i = i + 1
+            ' A constraint left with no coefficients is removed entirely, and the next one moves to i.
+            If Me.cp.CNS(i).CNSCF.Count = 0 Then
+                Me.cp.CNS.Remove(i)
+            Else
+                i = i + 1
+            End If
         End While
 
         DefaultNonResults()
@@ -1159,7 +1164,8 @@ L0:
         Dim miv As Single = Single.MaxValue
         PivCk = Me.sol_tables(0) 'this is being added inside and hence = .tables.item(0)
         ' Only the decision and spv_ columns (2 to nn_dv + nn_spv + 1) are scanned. With no
-        ' negative entry there, the run stops as infeasible before any pivot.
+        ' negative entry there and an artificial in the basis, the run stops as infeasible before
+        ' any pivot; with only <= constraints the first tableau is already optimal.
         For j = 2 To Me.nn_dv + Me.nn_spv + 1 ' starting from 2 to the end   after RHS col
             'Determine most -ve val in row0
             'find the pivot col
@@ -1167,7 +1173,7 @@ L0:
                 miv = PivCk.Rows(0).RowValues(j).SinVal
             End If
         Next
-        If miv >= 0 Then
+        If miv >= 0 And Me.nn_slv < ntcp_cn Then
             msgstr1 = "INFEASIBLE SOLUTION"
         End If
     End Sub
@@ -1723,7 +1729,7 @@ L0:
                 If ans1 = MsgBoxResult.Cancel Then
                     e.Cancel = True
                 ElseIf ans1 = MsgBoxResult.Yes Then
-                    Me.grd.EndInit()
+                    Me.grd.FinishEditing()
                 Else
                     'discard data and end edit.
                 End If
@@ -1792,7 +1798,7 @@ L0:
     ''' serializable.
     ''' </summary>
     Private Sub SaveData(ByVal data_file As String)
-        Dim F_stream As New FileStream(data_file, FileMode.OpenOrCreate, FileAccess.Write)
+        Dim F_stream As New FileStream(data_file, FileMode.Create, FileAccess.Write)
         Dim Bf As New BinaryFormatter()
         Bf.Serialize(F_stream, Me.cp)
         F_stream.Close()

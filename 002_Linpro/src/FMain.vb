@@ -40,6 +40,7 @@ Public Class FMain
         ' 1. Gets the data from file
         Dim fs As New FileStream(data_file, FileMode.Open, FileAccess.Read)
         Dim formatter As New BinaryFormatter()
+        formatter.Binder = New DataBinder()
         Dim cp As CLinpro = CType(formatter.Deserialize(fs), CLinpro)
         fs.Close() ' closes the file stream.
         ' 2. Sets up the child window
@@ -55,6 +56,7 @@ Public Class FMain
         fg.Show()
         Exit Sub
 err_in_func:
+        If (Not fs Is Nothing) Then fs.Close()
         If (Not fg Is Nothing) Then
             fg = Nothing
         End If
@@ -162,8 +164,9 @@ err_in_func:
                 Exit For
             End If
         Next j
-        If cols_count < 3 Then
+        If cols_count < 2 Then
             msgstr = "Insufficient number of decision variables from the import file." & vbCrLf & "Minimum requirement: 2 decision variables. "
+            Exit Sub
         End If
         cols_count_obj = cols_count
         For j = 0 To cols_count_obj - 1
@@ -304,5 +307,19 @@ err_in_func:
         Next frm
         Return False
     End Function
+
+    ''' <summary>
+    ''' Lets a data file build only this program's own classes and the ArrayList they keep their
+    ''' items in; any other type stops the load.
+    ''' </summary>
+    Private Class DataBinder
+        Inherits SerializationBinder
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim t As Type = GetType(FMain).Assembly.GetType(typeName)
+            If t Is Nothing And typeName = GetType(ArrayList).FullName Then t = GetType(ArrayList)
+            If t Is Nothing Then Throw New SerializationException(typeName)
+            Return t
+        End Function
+    End Class
 
 End Class

@@ -41,10 +41,11 @@ Partial Public Class frmAbout
 				SysInfoPath = ""
 			Else
 				SysInfoPath = SysInfoKey.GetValue(gREGVALSYSINFO, "")
+				SysInfoKey.Close()
 			End If
 			' Try To Get System Info Program Path Only From Registry...
 			If SysInfoPath = "" Then
-				SysInfoPath = Microsoft.Win32.Registry.LocalMachine.GetValue(gREGKEYSYSINFOLOC & "\" & gREGVALSYSINFOLOC, "")
+				SysInfoPath = Microsoft.Win32.Registry.GetValue(Microsoft.Win32.Registry.LocalMachine.Name & "\" & gREGKEYSYSINFOLOC, gREGVALSYSINFOLOC, "")
 				' Validate Existance Of Known 32 Bit File Version
 				If SysInfoPath <> "" Then
 					' Only a folder is stored here, so the file name is appended, and only when

@@ -120,7 +120,7 @@ Partial Public Class Ftest
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Program Files\Microsoft Visual Studio .NET 2003\Common7\IDE\LinproHelp.chm"
+        Me.HelpProvider1.HelpNamespace = System.Windows.Forms.Application.StartupPath & "\LinproHelp.chm"
         '
         'Ftest
         '

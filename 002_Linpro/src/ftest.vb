@@ -85,6 +85,11 @@ Partial Public Class Ftest
         cstyle = grd2.Styles.Add("xyz")
         cstyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
         rgfull.Style = cstyle
+        ' Each step header keeps its bold style over the whole-grid style.
+        For i = 0 To stab_count - 1
+            crg = grd2.GetCellRange(i * (3 + stabs(0).Rows.Count), 0)
+            crg.Style = grd2.Styles.Add("abc")
+        Next
     End Sub
 
 
@@ -156,6 +161,8 @@ Partial Public Class Ftest
         fstyle = grd2.Styles.Add("xyz")
         fstyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
         rgfull.Style = fstyle
+        ' The step header keeps its bold style over the whole-grid style.
+        crg.Style = cstyle
     End Sub
 
     Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick

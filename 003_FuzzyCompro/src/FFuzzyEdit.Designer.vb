@@ -168,8 +168,7 @@ Partial Class FFuzzyEdit
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Program Files\Microsoft Visual Studio .NET 2003\Common7\IDE\FuzzyComproHelp.ch" & _
-            "m"
+        Me.HelpProvider1.HelpNamespace = System.Windows.Forms.Application.StartupPath & "\FuzzyComproHelp.chm"
         '
         'FFuzzyEdit
         '

@@ -131,6 +131,9 @@ Public Class FFuzzyEdit
 
         End If
 
+        ' The combo change handler that the setup triggers marks no user change.
+        isdirty = False
+
     End Sub
 
 
@@ -323,9 +326,9 @@ Public Class FFuzzyEdit
         If rbCrisp.Checked Then
 
             If Not IsNumeric(txtCrisp.Text) Then Return "Not OK"
-            ' At OK, a crisp value must be strictly positive. Zero or a negative value leads to
-            ' the discard prompt.
-            If Not CSng(txtCrisp.Text) > 0 Then Return "Not OK"
+            ' At OK, as in txtCrisp_Validating, a negative value is refused only for a weight or
+            ' parameter-p and leads to the discard prompt.
+            If (row_g = 1 Or row_g = 4 + nn_al_g) And CSng(txtCrisp.Text) < 0 Then Return "Not OK"
 
             Return "OK"
 

@@ -235,6 +235,7 @@ unexpected_error:
 
         Dim fs As New System.IO.FileStream(data_file, System.IO.FileMode.Open, System.IO.FileAccess.Read)
         Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+        formatter.Binder = New DataBinder()
         Dim cp As CFuzzyCompro
         Dim dataeditor As FGrid
 
@@ -253,6 +254,7 @@ unexpected_error:
 
         Exit Sub
 load_error:
+        If Not fs Is Nothing Then fs.Close()
         If Not dataeditor Is Nothing Then dataeditor = Nothing
         MsgBox("Error opening the data.", MsgBoxStyle.Critical)
         Exit Sub
@@ -341,5 +343,19 @@ load_error:
     Private Sub mnuHelpCompro_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpCompro.Click
         Help.ShowHelp(Me, HelpProvider1.HelpNamespace, "fcp_overview.htm")
     End Sub
+
+    ''' <summary>
+    ''' Lets a data file build only this program's own classes and the ArrayList they keep their
+    ''' items in; any other type stops the load.
+    ''' </summary>
+    Private Class DataBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim t As Type = GetType(FMain).Assembly.GetType(typeName)
+            If t Is Nothing And typeName = GetType(ArrayList).FullName Then t = GetType(ArrayList)
+            If t Is Nothing Then Throw New System.Runtime.Serialization.SerializationException(typeName)
+            Return t
+        End Function
+    End Class
 
 End Class

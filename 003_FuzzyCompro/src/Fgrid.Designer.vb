@@ -288,8 +288,7 @@ Partial Class FGrid
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Program Files\Microsoft Visual Studio .NET 2003\Common7\IDE\FuzzyComproHelp.c" & _
-            "hm"
+        Me.HelpProvider1.HelpNamespace = System.Windows.Forms.Application.StartupPath & "\FuzzyComproHelp.chm"
         '
         'FGrid
         '

@@ -58,7 +58,7 @@ Public Class FGrid
         '' Ending the current edit operation
         If Not grd.Editor Is Nothing Then
             If grd.Editor.Text <> grd(grd.Row, grd.Col) Then
-                grd.EndInit()
+                grd.FinishEditing()
             End If
         End If
         '' checking if the criteria weigts are numbers
@@ -419,7 +419,10 @@ Public Class FGrid
 
     Private Sub grd_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles grd.AfterEdit
         Dim st1 As String
-        ' Every committed edit is revalidated; on success the grid is redrawn from cp.
+        ' Every committed edit marks the grid changed, so that cp is rebuilt from it, and is
+        ' revalidated; on success the grid is redrawn from cp.
+        IsDirty = True
+        IsGridChanged = True
         st1 = IsGridDataOK()
         If st1 = "OK" Then
             PopulateGridAndData()
@@ -431,7 +434,7 @@ Public Class FGrid
     Private Sub grd_ValidateEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.ValidateEditEventArgs) Handles grd.ValidateEdit
         On Error GoTo grd_ValidateEdit_Error
         If anr1.Contains(e.Row, e.Col) Or anr2.Contains(e.Row, e.Col) Then
-            If CType(grd(e.Row, e.Col), String).Length > 0 Then
+            If grd.Editor.Text.Length > 0 Then
                 IsDirty = True
                 IsGridChanged = True
                 If anr1.Contains(e.Row, e.Col) Then
@@ -487,7 +490,7 @@ grd_ValidateEdit_Error:
         Dim bf As BinaryFormatter
         ' The whole cp object graph is serialised, so every type reachable from it must be
         ' serialisable.
-        myStream = New IO.FileStream(data_file, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+        myStream = New IO.FileStream(data_file, IO.FileMode.Create, IO.FileAccess.Write)
         bf = New BinaryFormatter
         bf.Serialize(myStream, cp)
         myStream.Close()
@@ -526,7 +529,7 @@ grd_ValidateEdit_Error:
                 If ans = MsgBoxResult.Cancel Then
                     e.Cancel = True
                 ElseIf ans = MsgBoxResult.Yes Then
-                    grd.EndInit()
+                    grd.FinishEditing()
                 End If
             End If
         End If
@@ -683,10 +686,10 @@ L0:     MsgBox("Unexpected error resulted while pasting data.", MsgBoxStyle.Crit
                 cp.CR(i).SinVal = Math.Round(CType(tt, Double), 4)
                 grd(1, i + 1) = Math.Round(CType(tt, Double), 3)
             Next
+            IsDirty = True
+            IsGridChanged = True
+            DefaultResultsToObject()
         End If
-        IsDirty = True
-        IsGridChanged = True
-        DefaultResultsToObject()
         Exit Sub
 L0:     MsgBox("There is a computational problem while normalizing weights.", MsgBoxStyle.Critical)
     End Sub
@@ -697,7 +700,7 @@ L0:     MsgBox("There is a computational problem while normalizing weights.", Ms
         Dim sum_wt As Single
         If Not grd.Editor Is Nothing Then
             If grd.Editor.Text <> grd(grd.Row, grd.Col) Then
-                grd.EndInit()
+                grd.FinishEditing()
             End If
         End If
         ' On invalid data the function returns Nothing, which never equals "Normal".
@@ -814,7 +817,9 @@ L0:     MsgBox("There is a computational problem while normalizing weights.", Ms
             Dim s_info As System.IO.FileInfo
             Dim s_r As System.IO.StreamWriter
             s_info = New System.IO.FileInfo("c:\fcompro_output.txt")
-            ' CreateText replaces the file on every ranking.
+            ' CreateText replaces the file on every ranking. A file that cannot be written does not
+            ' stop the ranking.
+            On Error Resume Next
             s_r = s_info.CreateText
             s_r.WriteLine("Fuzzy Membership Output")
             s_r.WriteLine("")
@@ -828,6 +833,7 @@ L0:     MsgBox("There is a computational problem while normalizing weights.", Ms
                 Next
             Next
             s_r.Close()
+            On Error GoTo L0
 
             '' PART: Finding the xtt values
             '' ----------------------------

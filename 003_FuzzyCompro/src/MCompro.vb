@@ -89,8 +89,9 @@ Friend Module MCompro
 
   Public Function FMUL(ByVal f1 As IA, ByVal f2 As IA) As IA
     Dim iat As IA
-    iat.a = f1.a * f2.a
-    iat.b = f1.b * f2.b
+    ' Bounds are the min and max of the four corner products, as signs may differ.
+    iat.a = Math.Min(Math.Min(f1.a * f2.a, f1.a * f2.b), Math.Min(f1.b * f2.a, f1.b * f2.b))
+    iat.b = Math.Max(Math.Max(f1.a * f2.a, f1.a * f2.b), Math.Max(f1.b * f2.a, f1.b * f2.b))
     Return (ZCHK(iat))
   End Function
 
@@ -350,7 +351,7 @@ Friend Module MCompro
     If indxml < 0 Then
       Return -1
     End If
-    indxmf = fm_str.IndexOf(")", 0)
+    indxmf = fm_str.IndexOf(")", indxml)
     If indxmf < 0 Then
       Return -1
     End If

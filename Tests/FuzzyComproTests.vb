@@ -170,9 +170,7 @@ Public Class FuzzyComproTests
                                    data.Close()
                                    Assert.Equal("Save the data?", UI.Messages(1))
                                    Assert.Same(data, main.ActiveMdiChild)
-                                   UI.Grid(data).Select(4, 0)
-                                   UI.Key(UI.Grid(data), Keys.F2)
-                                   UI.Grid(data).Editor.Text = "Beta"
+                                   UI.StartEdit(data, 4, 0, "Beta")
                                    UI.Reply("Yes", "Yes")
                                    data.Close()
                                    Assert.Equal("Data is being edited. End Edit?", UI.Messages(2))
@@ -264,9 +262,7 @@ Public Class FuzzyComproTests
     Public Sub InsertAndDelete_AddAndRemoveCriteriaAndAlternatives_WithTheirRefusals()
         UI.Run(GetType(FMain), Sub(main)
                                    Dim data As FGrid = Import(main, ",C1,C2", ",1,1", "A,1,1", "B,2,2", "2")
-                                   UI.Grid(data).Select(3, 1)
-                                   UI.Key(UI.Grid(data), Keys.F2)
-                                   UI.Grid(data).Editor.Text = "4"
+                                   UI.StartEdit(data, 3, 1, "4")
                                    UI.Click(data, "Edit", "Insert", "New Criterion")
                                    Assert.Equal("4", UI.Cells(data, 3, 1, 3, 1))
                                    UI.Click(data, "Edit", "Insert", "New Alternative")

@@ -136,9 +136,7 @@ Public Class LinproTests
                                    data.Close()
                                    Assert.Equal("Save the data?", UI.Messages(0))
                                    Assert.Same(data, main.ActiveMdiChild)
-                                   UI.Grid(data).Select(2, 2)
-                                   UI.Key(UI.Grid(data), Keys.F2)
-                                   UI.Grid(data).Editor.Text = "6"
+                                   UI.StartEdit(data, 2, 2, "6")
                                    UI.Reply("Yes", "Yes")
                                    data.Close()
                                    Assert.Equal("Data is being edited. End Edit?", UI.Messages(1))

@@ -135,11 +135,18 @@ Public Module UI
     ''' Edits a grid cell as the user does: F2 on the cell, the text typed, Enter.
     ''' </summary>
     Public Sub Edit(ByVal f As Control, ByVal row As Integer, ByVal col As Integer, ByVal text As String)
+        StartEdit(f, row, col, text)
+        Key(Grid(f).Editor, Keys.Enter)
+    End Sub
+
+    ''' <summary>
+    ''' F2 on the cell and the text typed, with the edit left open.
+    ''' </summary>
+    Public Sub StartEdit(ByVal f As Control, ByVal row As Integer, ByVal col As Integer, ByVal text As String)
         Dim g As C1.Win.C1FlexGrid.C1FlexGrid = Grid(f)
         g.Select(row, col)
         Key(g, Keys.F2)
         g.Editor.Text = text
-        Key(g.Editor, Keys.Enter)
     End Sub
 
     ''' <summary>

@@ -147,10 +147,6 @@ Public Class FFuzzyEdit
 
         SetUpEdit(nval_reset, fval_reset)
 
-        ' This is cleared after SetUpEdit because the combo change handler it can trigger sets
-        ' isdirty.
-        isdirty = False
-
     End Sub
 
 

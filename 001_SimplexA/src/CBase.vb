@@ -259,7 +259,6 @@ Public Class CRow
     ''' row.
     ''' </summary>
     Public Sub New(ByVal mRowValues As ColValues)
-        m_rowValues = New ColValues
         m_rowValues = mRowValues
     End Sub
 
@@ -268,9 +267,6 @@ Public Class CRow
             Return m_rowValues
         End Get
         Set(ByVal Value As ColValues)
-            If m_rowValues Is Nothing Then
-                m_rowValues = New ColValues
-            End If
             m_rowValues = Value
         End Set
     End Property
@@ -290,9 +286,7 @@ Public Class CTable
     ''' The given collections are kept by reference and are not copied.
     ''' </summary>
     Public Sub New(ByVal mVarNames As ColNames, ByVal mRows As ColRows, ByVal mZVal As Single, ByVal mIterCount As Integer, ByVal mResCode As String)
-        m_varNames = New ColNames
         m_varNames = mVarNames
-        m_rows = New ColRows
         m_rows = mRows
         m_zval = mZVal
         m_iterCount = mIterCount
@@ -303,9 +297,6 @@ Public Class CTable
             Return m_varNames
         End Get
         Set(ByVal Value As ColNames)
-            If m_varNames Is Nothing Then
-                m_varNames = New ColNames
-            End If
             m_varNames = Value
         End Set
     End Property
@@ -315,9 +306,6 @@ Public Class CTable
             Return m_rows
         End Get
         Set(ByVal Value As ColRows)
-            If m_rows Is Nothing Then
-                m_rows = New ColRows
-            End If
             m_rows = Value
         End Set
     End Property
@@ -362,7 +350,6 @@ Public Class CSimplexA
     ''' Keeps the caller's ColTables by reference and does not copy it.
     ''' </summary>
     Public Sub New(ByVal mTables As ColTables)
-        m_tables = New ColTables
         m_tables = mTables
     End Sub
     Property Tables() As ColTables
@@ -370,9 +357,6 @@ Public Class CSimplexA
             Return m_tables
         End Get
         Set(ByVal Value As ColTables)
-            If m_tables Is Nothing Then
-                m_tables = New ColTables
-            End If
             m_tables = Value
         End Set
     End Property

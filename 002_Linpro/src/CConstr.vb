@@ -29,7 +29,6 @@ Public Class CConstr
     ''' </summary>
     Public Sub New(ByVal mCoeff As ColVar, ByVal mInEq As String, ByVal mRHV As Single, ByVal mOptConstr As Single)
 
-        m_coeff = New ColVar
         m_coeff = mCoeff
         m_ineq = mInEq
         m_rhv = mRHV
@@ -65,9 +64,6 @@ Public Class CConstr
             Return Me.m_coeff
         End Get
         Set(ByVal Value As ColVar)
-            If Me.m_coeff Is Nothing Then
-                Me.m_coeff = New ColVar
-            End If
             Me.m_coeff = Value
         End Set
     End Property

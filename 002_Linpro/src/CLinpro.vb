@@ -55,9 +55,6 @@ Option Explicit On
             Return Me.m_vars
         End Get
         Set(ByVal Value As ColVar)
-            If Me.m_vars Is Nothing Then
-                Me.m_vars = New ColVar
-            End If
             Me.m_vars = Value
         End Set
     End Property
@@ -67,9 +64,6 @@ Option Explicit On
             Return Me.m_coeff
         End Get
         Set(ByVal Value As ColVar)
-            If Me.m_coeff Is Nothing Then
-                Me.m_coeff = New ColVar
-            End If
             Me.m_coeff = value
         End Set
     End Property
@@ -96,9 +90,6 @@ Option Explicit On
             Return Me.m_constr
         End Get
         Set(ByVal Value As ColConstr)
-            If Me.m_constr Is Nothing Then
-                Me.m_constr = New ColConstr
-            End If
             Me.m_constr = Value
         End Set
     End Property

@@ -21,7 +21,6 @@ Public Class CAL
         MyBase.New()
         m_AL_name = mALName
 
-        m_col_CRV = New ColBase
         m_col_CRV = mColCRV
     End Sub
 
@@ -41,9 +40,6 @@ Public Class CAL
             Return m_col_CRV
         End Get
         Set(ByVal Value As ColBase)
-            If m_col_CRV Is Nothing Then
-                m_col_CRV = New ColBase
-            End If
             m_col_CRV = Value
         End Set
     End Property

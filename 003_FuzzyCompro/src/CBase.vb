@@ -26,7 +26,6 @@ Public Class CBase
         m_StrVal = mStrVal
         m_SinVal = mSinVal
         m_IntVal = mIntVal
-        m_MemVal = New CFuzzyMem
         m_MemVal = mMemVal
 
     End Sub
@@ -38,9 +37,6 @@ Public Class CBase
             Return m_MemVal
         End Get
         Set(ByVal Value As CFuzzyMem)
-            If m_MemVal Is Nothing Then
-                m_MemVal = New CFuzzyMem
-            End If
             m_MemVal = Value
         End Set
     End Property

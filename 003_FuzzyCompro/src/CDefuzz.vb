@@ -26,7 +26,6 @@ Public Class CDefuzz
         m_RankStr = mRankStr
         m_DfDM = mDfDM
         m_Rank = mRank
-        m_DM = New ColFPoint
         m_DM = mDM
 
     End Sub
@@ -39,9 +38,6 @@ Public Class CDefuzz
             Return m_DM
         End Get
         Set(ByVal Value As ColFPoint)
-            If m_DM Is Nothing Then
-                m_DM = New ColFPoint
-            End If
             m_DM = Value
         End Set
     End Property

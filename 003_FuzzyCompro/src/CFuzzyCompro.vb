@@ -38,9 +38,6 @@ Public Class CFuzzyCompro
             Return m_col_defuzz
         End Get
         Set(ByVal Value As ColDefuzz)
-            If m_col_defuzz Is Nothing Then
-                m_col_defuzz = New ColDefuzz
-            End If
             m_col_defuzz = Value
         End Set
     End Property
@@ -50,9 +47,6 @@ Public Class CFuzzyCompro
             Return m_AL
         End Get
         Set(ByVal Value As ColAL)
-            If m_AL Is Nothing Then
-                m_AL = New ColAL
-            End If
             m_AL = Value
         End Set
     End Property
@@ -62,9 +56,6 @@ Public Class CFuzzyCompro
             Return m_FPara
         End Get
         Set(ByVal Value As CBase)
-            If m_FPara Is Nothing Then
-                m_FPara = New CBase
-            End If
             m_FPara = Value
         End Set
     End Property
@@ -75,9 +66,6 @@ Public Class CFuzzyCompro
             Return m_CR
         End Get
         Set(ByVal Value As ColBase)
-            If m_CR Is Nothing Then
-                m_CR = New ColBase
-            End If
             m_CR = Value
         End Set
     End Property

@@ -16,7 +16,6 @@ Public Class CQPR
     Public Sub New(ByVal mqval As Single, ByVal mColDefuzz As ColBase)
         MyBase.New()
         m_qVal = mqval
-        m_col_Defuzz = New ColBase
         m_col_Defuzz = mColDefuzz
     End Sub
 
@@ -36,9 +35,6 @@ Public Class CQPR
             Return m_col_Defuzz
         End Get
         Set(ByVal Value As ColBase)
-            If m_col_Defuzz Is Nothing Then
-                m_col_Defuzz = New ColBase
-            End If
             m_col_Defuzz = Value
         End Set
     End Property

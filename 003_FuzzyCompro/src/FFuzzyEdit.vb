@@ -158,8 +158,7 @@ Public Class FFuzzyEdit
 
 
         If Not IsNumeric(txtCrisp.Text) Then
-            ' Style 48 shows the exclamation icon.
-            MsgBox("Numeric value expected.", 48)
+            MsgBox("Numeric value expected.", MsgBoxStyle.Exclamation)
             e.Cancel = True
             Exit Sub
         End If
@@ -169,7 +168,7 @@ Public Class FFuzzyEdit
         If row_g = 1 Or row_g = 4 + nn_al_g Then
             If CSng(txtCrisp.Text) < 0 Then
 
-                MsgBox("Non-negative numeric value expected.", 48)
+                MsgBox("Non-negative numeric value expected.", MsgBoxStyle.Exclamation)
                 e.Cancel = True
                 Exit Sub
 
@@ -358,7 +357,7 @@ Public Class FFuzzyEdit
         For ii = 0 To grdPara.Rows.Count - 1
 
             If Not IsNumeric(grdPara(ii, 1)) Then
-                MsgBox("Numeric value expected.", 48)
+                MsgBox("Numeric value expected.", MsgBoxStyle.Exclamation)
                 Exit Sub
             End If
 
@@ -375,7 +374,7 @@ Public Class FFuzzyEdit
                 ' accepted.
                 If CSng(grdPara(0, 1)) <= CSng(grdPara(1, 1)) And CSng(grdPara(1, 1)) <= CSng(grdPara(2, 1)) Then
                 Else
-                    MsgBox("Parameter values are not in the increasing sequence.", 48)
+                    MsgBox("Parameter values are not in the increasing sequence.", MsgBoxStyle.Exclamation)
                     Exit Sub
 
                 End If
@@ -405,7 +404,7 @@ Public Class FFuzzyEdit
 
                 If CSng(grdPara(0, 1)) <= CSng(grdPara(1, 1)) And CSng(grdPara(1, 1)) <= CSng(grdPara(2, 1)) And CSng(grdPara(2, 1)) <= CSng(grdPara(3, 1)) Then
                 Else
-                    MsgBox("Parameter values are not in the increasing sequence.", 48)
+                    MsgBox("Parameter values are not in the increasing sequence.", MsgBoxStyle.Exclamation)
                     Exit Sub
 
                 End If
@@ -434,7 +433,7 @@ Public Class FFuzzyEdit
                 ' The order must be strict because b-a is used as a divisor and as the loop step.
                 If CSng(grdPara(0, 1)) < CSng(grdPara(1, 1)) Then
                 Else
-                    MsgBox("Parameter values are not in the increasing sequence.", 48)
+                    MsgBox("Parameter values are not in the increasing sequence.", MsgBoxStyle.Exclamation)
                     Exit Sub
 
                 End If
@@ -470,7 +469,7 @@ Public Class FFuzzyEdit
             Case "SigmMF"
                 If CSng(grdPara(0, 1)) < CSng(grdPara(1, 1)) Then
                 Else
-                    MsgBox("Parameter values are not in the increasing sequence.", 48)
+                    MsgBox("Parameter values are not in the increasing sequence.", MsgBoxStyle.Exclamation)
                     Exit Sub
 
                 End If
@@ -505,7 +504,7 @@ Public Class FFuzzyEdit
 
                 If CSng(grdPara(0, 1)) < CSng(grdPara(1, 1)) Then
                 Else
-                    MsgBox("Parameter values are not in the increasing sequence.", 48)
+                    MsgBox("Parameter values are not in the increasing sequence.", MsgBoxStyle.Exclamation)
                     Exit Sub
 
                 End If
@@ -537,7 +536,7 @@ Public Class FFuzzyEdit
             Case "LSigmMF"
                 If CSng(grdPara(0, 1)) < CSng(grdPara(1, 1)) Then
                 Else
-                    MsgBox("Parameter values are not in the increasing sequence.", 48)
+                    MsgBox("Parameter values are not in the increasing sequence.", MsgBoxStyle.Exclamation)
                     Exit Sub
 
                 End If
@@ -564,7 +563,7 @@ Public Class FFuzzyEdit
             Case "ILSigmMF"
                 If CSng(grdPara(0, 1)) < CSng(grdPara(1, 1)) Then
                 Else
-                    MsgBox("Parameter values are not in the increasing sequence.", 48)
+                    MsgBox("Parameter values are not in the increasing sequence.", MsgBoxStyle.Exclamation)
                     Exit Sub
 
                 End If
@@ -720,10 +719,10 @@ Public Class FFuzzyEdit
 
         If rbFuzzy.Checked Then
             If cmbMemFun.Text = "" Then
-                MsgBox("Incorrect selection of membership function.", 48)
+                MsgBox("Incorrect selection of membership function.", MsgBoxStyle.Exclamation)
                 Exit Sub
             ElseIf Not IsNumeric(grdPara(grdPara.RowSel, 1)) Then
-                MsgBox("Numeric value expected.", 48)
+                MsgBox("Numeric value expected.", MsgBoxStyle.Exclamation)
                 Exit Sub
 
             End If

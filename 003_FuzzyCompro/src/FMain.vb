@@ -37,7 +37,7 @@ Public Class FMain
             Else
                 Dim dataimport As New FGrid()
                 dataimport.MdiParent = Me
-                fcnt_data = fcnt_data + CInt(1)
+                fcnt_data = fcnt_data + 1
                 dataimport.Text = "Unnamed_" & CStr(fcnt_data)
                 dataimport.file_name = "Unnamed_" & CStr(fcnt_data)
                 dataimport.cp = cp
@@ -175,7 +175,7 @@ load_error:
         cr_defuzz = New ColDefuzz
 
         For lpY = 0 To colct - 1
-            cr_defuzz.Add(New CDefuzz("-9.999 [9]", CSng(-9.999), 9, New ColFPoint))
+            cr_defuzz.Add(New CDefuzz("-9.999 [9]", -9.999, 9, New ColFPoint))
         Next
         cp.Defuzz = cr_defuzz
 
@@ -222,7 +222,7 @@ unexpected_error:
             dataeditor.SetUpNewGrid()
 
             dataeditor.MdiParent = Me
-            fcnt_data = fcnt_data + CInt(1)
+            fcnt_data = fcnt_data + 1
             dataeditor.Text = "Unnamed_" & CStr(fcnt_data)
             dataeditor.file_name = "Unnamed_" & CStr(fcnt_data)
             dataeditor.IsDirty = True
@@ -247,7 +247,6 @@ unexpected_error:
         dataeditor.MdiParent = Me
         dataeditor.Text = DirDisplyName(data_file)
         dataeditor.file_name = data_file
-        dataeditor.cp = New CFuzzyCompro
         dataeditor.cp = cp
         dataeditor.PopulateGridAndData()
         dataeditor.Show()

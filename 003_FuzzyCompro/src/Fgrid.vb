@@ -16,7 +16,7 @@ Public Class FGrid
     ''' <summary>
     ''' Cell ranges set in PopulateGridLayout: nr1 weights, nr2 value matrix, nr4 parameter p.
     ''' </summary>
-    Private nr1, nr2, nr3 As CellRange
+    Private nr1, nr2 As CellRange
     ''' <summary>
     ''' anr1 criterion names, anr2 alternative names.
     ''' </summary>
@@ -42,7 +42,6 @@ Public Class FGrid
     ''' </summary>
     Public nn_pr As Integer
 
-    Private grd_val1 As Object, grd_str1 As Object
     Public IsDirty As Boolean = False '' To decide whether the data is dirty -> save-> Si/NO
     Public file_name As String
     Private pgsetup() As Object
@@ -54,7 +53,7 @@ Public Class FGrid
     '' Checks the data format in the grid 
     Private Function IsGridDataOK() As String
         Dim rl, ru, cl, cu As Integer
-        Dim c0, c1, r0, r1 As Integer
+        Dim c0, r0 As Integer
         '' Ending the current edit operation
         If Not grd.Editor Is Nothing Then
             If grd.Editor.Text <> grd(grd.Row, grd.Col) Then
@@ -115,7 +114,7 @@ Public Class FGrid
         cl = anr1.c1 : cu = anr1.c2
         For r0 = rl To ru
             For c0 = cl To cu
-                If CStr(grd(r0, c0)).ToString.Length <= 0 Then
+                If CStr(grd(r0, c0)).Length <= 0 Then
                     grd.RowSel() = r0
                     grd.ColSel() = c0
                     Return "Valid name is expected for criteria name."
@@ -127,7 +126,7 @@ Public Class FGrid
         cl = anr2.c1 : cu = anr2.c2
         For r0 = rl To ru
             For c0 = cl To cu
-                If CStr(grd(r0, c0)).ToString.Length <= 0 Then
+                If CStr(grd(r0, c0)).Length <= 0 Then
                     Return "Valid name is expected for alternative."
                 End If
             Next
@@ -285,20 +284,20 @@ Public Class FGrid
 
     '' puts the layout in the Grid Fuzzy Comprocessor 
     Public Sub PopulateGridLayout()
-        Dim xx, sDenorm, sMassed As CellStyle
+        Dim sBack, sData, sRes As CellStyle
         Dim xrange As CellRange
         ' Clears contents and styles, so the row and column counts must already be set. The ranges
         ' below are built from nn_cr and nn_al.
         grd.Clear(ClearFlags.All)
-        sDenorm = grd.Styles.Add("myData")
-        sMassed = grd.Styles.Add("myRes")
-        xx = grd.Styles.Add("myBack")
-        xx.BackColor = Color.LightBlue
-        sDenorm.BackColor = Color.White
-        sDenorm.TextAlign = TextAlignEnum.LeftCenter
-        sMassed.BackColor = Color.LightYellow
+        sData = grd.Styles.Add("myData")
+        sRes = grd.Styles.Add("myRes")
+        sBack = grd.Styles.Add("myBack")
+        sBack.BackColor = Color.LightBlue
+        sData.BackColor = Color.White
+        sData.TextAlign = TextAlignEnum.LeftCenter
+        sRes.BackColor = Color.LightYellow
         xrange = grd.GetCellRange(0, 0, grd.Rows.Count - 1, grd.Cols.Count - 1)
-        xrange.Style = xx
+        xrange.Style = sBack
         '' Puting Labels
         grd(0, 0) = "Criteron"
         grd(1, 0) = "Weight"
@@ -312,9 +311,9 @@ Public Class FGrid
         anr1 = grd.GetCellRange(0, 1, 0, nn_cr)
         anr2 = grd.GetCellRange(3, 0, 2 + nn_al, 0)
         rsp = grd.GetCellRange(7 + nn_al, 0, 6 + 2 * nn_al, 1)
-        nr1.Style = sDenorm : nr2.Style = sDenorm : nr4.Style = sDenorm
-        anr1.Style = sDenorm : anr2.Style = sDenorm
-        rsp.Style = sMassed
+        nr1.Style = sData : nr2.Style = sData : nr4.Style = sData
+        anr1.Style = sData : anr2.Style = sData
+        rsp.Style = sRes
     End Sub
 
     '' New criterion is added: resulting into Changes in cp, make grid persistant
@@ -344,7 +343,7 @@ Public Class FGrid
 
     '' Changes all the results to default values
     Private Sub DefaultResultsToObject(ByVal pr_index As Integer)
-        Dim i, j, ni As Integer
+        Dim i, j As Integer
         For i = 0 To nn_al - 1
             cp.Defuzz(i).DfDM = -9.999
             cp.Defuzz(i).Rank = 9
@@ -359,7 +358,7 @@ Public Class FGrid
     ''' 1, so the outer loop runs once.
     ''' </summary>
     Private Sub DefaultResultsToObject()
-        Dim i, j, ni, k As Integer
+        Dim i, j, k As Integer
         For k = 0 To nn_pr - 1
             For i = 0 To nn_al - 1
                 cp.Defuzz(i).DfDM = -9.999
@@ -384,9 +383,7 @@ Public Class FGrid
         End If
         MCompro.cnt_al += 1
         nrCRT = New ColBase
-        Dim x As String
         For i = 0 To nn_cr - 1
-            x = cp.CR(i).StrVal
             nrCRT.Add(New CBase(cp.CR(i).StrVal, MCompro.NullFM(), 9999, 0))
         Next
         cp.AL.Add(New CAL("NewALT_" & CType(MCompro.cnt_al, String), nrCRT))
@@ -523,9 +520,7 @@ grd_ValidateEdit_Error:
         Dim ans As MsgBoxResult
         If Not grd.Editor Is Nothing Then
             If grd.Editor.Text <> grd(grd.Row, grd.Col) Then
-                ' MsgBoxStyle.AbortRetryIgnore (2) Or OkCancel (1) gives 3, the YesNoCancel button
-                ' set, so the answers tested below are Yes, No and Cancel.
-                ans = MsgBox("Data is being edited. End Edit?", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.OkCancel Or MsgBoxStyle.Question)
+                ans = MsgBox("Data is being edited. End Edit?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question)
                 If ans = MsgBoxResult.Cancel Then
                     e.Cancel = True
                 ElseIf ans = MsgBoxResult.Yes Then
@@ -535,7 +530,7 @@ grd_ValidateEdit_Error:
         End If
         ' Unnamed data always prompts, even when unchanged.
         If IsDirty Or file_name.Substring(0, 8) = "Unnamed_" Then
-            ans = MsgBox("Save the data?", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.OkCancel Or MsgBoxStyle.Question)
+            ans = MsgBox("Save the data?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question)
             If ans = MsgBoxResult.Yes Then
                 mnuSaveProject_Click(Me, e)
                 ' Still dirty means the save was cancelled or failed validation.
@@ -632,9 +627,7 @@ L0:     MsgBox("Unexpected error resulted while pasting data.", MsgBoxStyle.Crit
     Private Sub mnuCheckGridData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCheckGridData.Click
         Dim ans1 As MsgBoxResult
         If IsEditorON() Then
-            ' The same combined flags as in OnClosing: the box shows Yes, No and Cancel, which
-            ' HandleEditor interprets.
-            ans1 = MsgBox("Data is being edited. Save edited data?", MsgBoxStyle.Question Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.OkCancel)
+            ans1 = MsgBox("Data is being edited. Save edited data?", MsgBoxStyle.Question Or MsgBoxStyle.YesNoCancel)
             HandleEditor(ans1)
         End If
         Dim st As String
@@ -652,7 +645,7 @@ L0:     MsgBox("Unexpected error resulted while pasting data.", MsgBoxStyle.Crit
         Dim ans1 As MsgBoxResult
         Dim str1 As String
         If IsEditorON() Then
-            ans1 = MsgBox("Data is being edited. Save edited data?", MsgBoxStyle.Question Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.OkCancel)
+            ans1 = MsgBox("Data is being edited. Save edited data?", MsgBoxStyle.Question Or MsgBoxStyle.YesNoCancel)
             HandleEditor(ans1)
         End If
         ' Only crisp weights can be normalised, so this check runs on the grid before validation.
@@ -683,8 +676,8 @@ L0:     MsgBox("Unexpected error resulted while pasting data.", MsgBoxStyle.Crit
         If ress = MsgBoxResult.Yes Then
             For i = 0 To cp.CR.Count - 1
                 tt = cp.CR(i).SinVal / sum
-                cp.CR(i).SinVal = Math.Round(CType(tt, Double), 4)
-                grd(1, i + 1) = Math.Round(CType(tt, Double), 3)
+                cp.CR(i).SinVal = Math.Round(tt, 4)
+                grd(1, i + 1) = Math.Round(tt, 3)
             Next
             IsDirty = True
             IsGridChanged = True
@@ -722,23 +715,22 @@ L0:     MsgBox("There is a computational problem while normalizing weights.", Ms
         On Error GoTo L0
         Dim ans1 As MsgBoxResult
         If IsEditorON() Then
-            ans1 = MsgBox("Data is being edited. Save edited data?", MsgBoxStyle.Question Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.OkCancel)
+            ans1 = MsgBox("Data is being edited. Save edited data?", MsgBoxStyle.Question Or MsgBoxStyle.YesNoCancel)
             HandleEditor(ans1)
         End If
 
         Dim st As String
         st = IsGridDataOK()
         If st = "OK" Then '' FG_RESULT
-            Dim i, ni, ni_al, i2, i1, j1, im, ip, jp, rank_2, ir_al, ir_cr, l1 As Integer
-            Dim nPlus, abc, abc1, abc2, abc3, abc4, abc5, abc7, abc9, abc10, abc11, abc12, abc13, abc4_0 As MCompro.IA
-            Dim abc6(), abc8() As MCompro.IA
-            Dim x0, p0, q0 As Single
+            Dim i, ni, ni_al, i2, i1, im, ir_al, ir_cr, l1 As Integer
+            Dim supp, dist, inv_p, one, p_cut, val_cut, gap, gap_den, gap_num, dm_sum, wt_p, gap_p, term, wt_cut As MCompro.IA
+            Dim worst(), best() As MCompro.IA
+            Dim x0 As Single
             '' Stuff to be incorporated for the vital computation
-            Dim min0, max0, max10, max01, min01, min10 As Single
+            Dim lo_min, up_max As Single
             Dim deno_tot, num_tot As Double
             Dim xtt, rank_t As Single
             Dim jtt, itt As Integer
-            Dim pp As ColFPoint
 
             '' values creation before the vital computation
             '' ----------------------------------------------
@@ -754,62 +746,59 @@ L0:     MsgBox("There is a computational problem while normalizing weights.", Ms
                 Next
             Next
             l1 = 100 + 1
-            For i1 = 1 To 51
+            For i1 = 1 To ALP_CUTS
                 ' 51 alpha levels from 0 to 1 in steps of 0.02; for example i1 = 26 gives 0.5.
-                x0 = (i1 - 1) / 50.0
+                x0 = (i1 - 1) / (ALP_CUTS - 1)
                 ni = nn_cr - 1
                 ni_al = nn_al - 1
-                ReDim abc6(ni)
-                ReDim abc8(ni)
+                ReDim worst(ni)
+                ReDim best(ni)
                 For ir_cr = 0 To ni
-                    min0 = Single.MinValue : max0 = Single.MaxValue
-                    max10 = Single.MinValue : max01 = Single.MaxValue
+                    lo_min = Single.MaxValue
+                    up_max = Single.MinValue
                     For ir_al = 0 To ni_al
                         ' At alpha 0 each criterion's support is scanned across all alternatives.
-                        ' max0 ends as the smallest lower bound and max10 as the largest upper
-                        ' bound; they become the crisp worst and best values abc6 and abc8.
-                        nPlus = MCompro.ACut(cp.AL(ir_al).CRV(ir_cr).MemVal, 0.0)
-                        If nPlus.a > min0 Then min0 = nPlus.a
-                        If nPlus.b > max10 Then max10 = nPlus.b
-                        If nPlus.a < max0 Then max0 = nPlus.a
-                        If nPlus.b < max01 Then max01 = nPlus.b
+                        ' lo_min ends as the smallest lower bound and up_max as the largest upper
+                        ' bound; they become the crisp worst and best values.
+                        supp = MCompro.ACut(cp.AL(ir_al).CRV(ir_cr).MemVal, 0.0)
+                        If supp.b > up_max Then up_max = supp.b
+                        If supp.a < lo_min Then lo_min = supp.a
                     Next
-                    abc6(ir_cr).a = max0 : abc6(ir_cr).b = max0
-                    abc8(ir_cr).a = max10 : abc8(ir_cr).b = max10
+                    worst(ir_cr).a = lo_min : worst(ir_cr).b = lo_min
+                    best(ir_cr).a = up_max : best(ir_cr).b = up_max
                 Next
-                abc3 = MCompro.ACut(cp.FPara.MemVal, x0)
-                pp = New ColFPoint
+                p_cut = MCompro.ACut(cp.FPara.MemVal, x0)
                 For ir_al = 0 To ni_al
-                    abc10.a = 0 : abc10.b = 0
+                    dm_sum.a = 0 : dm_sum.b = 0
                     For ir_cr = 0 To ni
-                        abc4 = MCompro.ACut(cp.AL(ir_al).CRV(ir_cr).MemVal, x0)
-                        abc4_0 = MCompro.ACut(cp.CR(ir_cr).MemVal, x0)
-                        abc9 = MCompro.FSUB(abc8(ir_cr), abc4)
-                        abc7 = MCompro.FSUB(abc8(ir_cr), abc6(ir_cr))
+                        val_cut = MCompro.ACut(cp.AL(ir_al).CRV(ir_cr).MemVal, x0)
+                        wt_cut = MCompro.ACut(cp.CR(ir_cr).MemVal, x0)
+                        gap_num = MCompro.FSUB(best(ir_cr), val_cut)
+                        gap_den = MCompro.FSUB(best(ir_cr), worst(ir_cr))
                         ' Normalised gap (best - value) / (best - worst): 0 for the best value and
                         ' 1 for the worst, in interval arithmetic at this alpha.
-                        abc5 = MCompro.FDIV(abc9, abc7)
-                        abc11 = MCompro.FEXP(abc4_0, abc3)
-                        abc12 = MCompro.FEXP(abc5, abc3)
-                        abc13 = MCompro.FMUL(abc11, abc12)
-                        abc10 = MCompro.FADD(abc10, abc13)
+                        gap = MCompro.FDIV(gap_num, gap_den)
+                        wt_p = MCompro.FEXP(wt_cut, p_cut)
+                        gap_p = MCompro.FEXP(gap, p_cut)
+                        term = MCompro.FMUL(wt_p, gap_p)
+                        dm_sum = MCompro.FADD(dm_sum, term)
                     Next
-                    abc2.a = 1 : abc2.b = 1
-                    abc1 = MCompro.FDIV(abc2, abc3)
+                    one.a = 1 : one.b = 1
+                    inv_p = MCompro.FDIV(one, p_cut)
                     ' Lp distance: (sum of w^p * gap^p)^(1/p) over the criteria, with weight, gap
                     ' and p all taken as alpha-cut intervals.
-                    abc = MCompro.FEXP(abc10, abc1)
+                    dist = MCompro.FEXP(dm_sum, inv_p)
                     ' The lower bound of the interval goes on the left branch, the upper bound on
                     ' the right.
-                    cp.Defuzz(ir_al).DM(i1 - 1).xx = CType(abc.a, Single)
+                    cp.Defuzz(ir_al).DM(i1 - 1).xx = CType(dist.a, Single)
                     cp.Defuzz(ir_al).DM(i1 - 1).yy = x0
                     '' Drawing the right side of the graph
-                    If i1 <> 51 Then
+                    If i1 <> ALP_CUTS Then
                         ' The right-branch index mirrors the left one: i2 = 102 - i1. Alpha 0
                         ' lands at DM(100) and alpha 0.98 at DM(51). i1 = 51 (alpha 1) writes only
                         ' DM(50), the apex. The left branch fills DM(0..50) with rising alpha.
                         i2 = l1 - i1 + 1
-                        cp.Defuzz(ir_al).DM(i2 - 1).xx = CType(abc.b, Single)
+                        cp.Defuzz(ir_al).DM(i2 - 1).xx = CType(dist.b, Single)
                         cp.Defuzz(ir_al).DM(i2 - 1).yy = x0
                     End If
                 Next
@@ -976,15 +965,14 @@ L0:     MsgBox("An unexpected computational problem has been found. Check/revise
         pg = grd.PrintParameters.PrintDocument
         ' The stored page setup is applied to the grid's print document before printing.
         If Not pgsetup Is Nothing Then
-            Dim with1 As System.Drawing.Printing.PageSettings
-            with1 = pg.DefaultPageSettings
-            with1.Margins = CType(pgsetup(0), System.Drawing.Printing.Margins)
-            with1.PaperSize = CType(pgsetup(1), System.Drawing.Printing.PaperSize)
-            with1.PaperSource = CType(pgsetup(2), System.Drawing.Printing.PaperSource)
-            with1.Landscape = CType(pgsetup(3), Boolean)
-            with1.PrinterResolution = CType(pgsetup(4), System.Drawing.Printing.PrinterResolution)
-            with1.PrinterSettings = CType(pgsetup(5), System.Drawing.Printing.PrinterSettings)
-            with1 = Nothing
+            With pg.DefaultPageSettings
+                .Margins = CType(pgsetup(0), System.Drawing.Printing.Margins)
+                .PaperSize = CType(pgsetup(1), System.Drawing.Printing.PaperSize)
+                .PaperSource = CType(pgsetup(2), System.Drawing.Printing.PaperSource)
+                .Landscape = CType(pgsetup(3), Boolean)
+                .PrinterResolution = CType(pgsetup(4), System.Drawing.Printing.PrinterResolution)
+                .PrinterSettings = CType(pgsetup(5), System.Drawing.Printing.PrinterSettings)
+            End With
         End If
         grd.PrintGrid("FuzzyCompro Grid", PrintGridFlags.ShowPreviewDialog)
     End Sub
@@ -993,15 +981,14 @@ L0:     MsgBox("An unexpected computational problem has been found. Check/revise
         Dim pg As System.Drawing.Printing.PrintDocument
         pg = grd.PrintParameters.PrintDocument
         If Not pgsetup Is Nothing Then
-            Dim with1 As System.Drawing.Printing.PageSettings
-            with1 = pg.DefaultPageSettings
-            with1.Margins = CType(pgsetup(0), System.Drawing.Printing.Margins)
-            with1.PaperSize = CType(pgsetup(1), System.Drawing.Printing.PaperSize)
-            with1.PaperSource = CType(pgsetup(2), System.Drawing.Printing.PaperSource)
-            with1.Landscape = CType(pgsetup(3), Boolean)
-            with1.PrinterResolution = CType(pgsetup(4), System.Drawing.Printing.PrinterResolution)
-            with1.PrinterSettings = CType(pgsetup(5), System.Drawing.Printing.PrinterSettings)
-            with1 = Nothing
+            With pg.DefaultPageSettings
+                .Margins = CType(pgsetup(0), System.Drawing.Printing.Margins)
+                .PaperSize = CType(pgsetup(1), System.Drawing.Printing.PaperSize)
+                .PaperSource = CType(pgsetup(2), System.Drawing.Printing.PaperSource)
+                .Landscape = CType(pgsetup(3), Boolean)
+                .PrinterResolution = CType(pgsetup(4), System.Drawing.Printing.PrinterResolution)
+                .PrinterSettings = CType(pgsetup(5), System.Drawing.Printing.PrinterSettings)
+            End With
         End If
         grd.PrintGrid("FuzzyCompro Grid", PrintGridFlags.ShowPageSetupDialog)
     End Sub
@@ -1065,8 +1052,7 @@ L0:     MsgBox("An unexpected computational problem has been found. Check/revise
 
     Private Sub mnuFuzzyDM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFuzzyDM.Click
         '' Check for the detailed output and make the plotting here 
-        Dim i2, i1, j1, im, jtt As Integer
-        Dim ytt As Single
+        Dim i1 As Integer
         For i1 = 0 To cp.Defuzz.Count - 1
             ' Curves exist only after Do Rank; any reset or rebuild of the results leaves them
             ' empty.

@@ -74,33 +74,33 @@ Partial Public Class FGrid
         '1. check that all objective fn and constr coeff  cells contain valid "single" data type
         '2. check that all constraint vars and dv vars names are not empty and  proper-1
         '3. check /do not allow duplicates (except it is not the one being changed-GridToObject() )
-        Dim ss, j, ir, ic As Integer
+        Dim rl, ru, cl, cu As Integer
         If ((Me.grd.Editor) IsNot Nothing) Then
             If (Me.grd.Editor.Text <> Me.grd.Item(Me.grd.Row, Me.grd.Col)) Then
                 Me.grd.FinishEditing()
             End If
         End If
         'OBJECTIVE
-        ir = nr1.r1
-        ss = nr1.r2
-        ic = nr1.c1
-        j = nr1.c2
+        rl = nr1.r1
+        ru = nr1.r2
+        cl = nr1.c1
+        cu = nr1.c2
 
         ' Every objective coefficient must be numeric; a blank cell fails here.
-        For r As Integer = ir To ss
-            For c As Integer = ic To j
+        For r As Integer = rl To ru
+            For c As Integer = cl To cu
                 If Not (IsNumeric(Me.grd.Item(r, c))) Then Return "Numeric value is expected for the coefficients of objective function."
             Next
         Next
         'CONSTRAINTS
 
-        ir = nr2.r1
-        ss = nr2.r2
-        ic = nr2.c1
-        j = nr2.c2
+        rl = nr2.r1
+        ru = nr2.r2
+        cl = nr2.c1
+        cu = nr2.c2
 
-        For r As Integer = ir To ss
-            For c As Integer = ic To j
+        For r As Integer = rl To ru
+            For c As Integer = cl To cu
                 ' A blank constraint coefficient is allowed and means the variable is absent from
                 ' that constraint.
                 If CStr(Me.grd.Item(r, c)) <> "" Then
@@ -109,50 +109,50 @@ Partial Public Class FGrid
             Next
         Next
 
-        ir = nr3.r1
-        ss = nr3.r2
-        ic = nr3.c1
-        j = nr3.c2
+        rl = nr3.r1
+        ru = nr3.r2
+        cl = nr3.c1
+        cu = nr3.c2
 
-        For r As Integer = ir To ss
-            For c As Integer = ic To j
+        For r As Integer = rl To ru
+            For c As Integer = cl To cu
                 If Not (IsNumeric(Me.grd.Item(r, c))) Then Return "Numeric value is expected for the RHS of constraints."
             Next
         Next
 
-        ir = anr.r1
-        ss = anr.r2
-        ic = anr.c1
-        j = anr.c2
+        rl = anr.r1
+        ru = anr.r2
+        cl = anr.c1
+        cu = anr.c2
 
-        For r As Integer = ir To ss
-            For c As Integer = ic To j
-                If Not CStr(Me.grd.Item(r, c)).ToString.Length > 0 Then Return "Valid name is expected for decision variable."
+        For r As Integer = rl To ru
+            For c As Integer = cl To cu
+                If Not CStr(Me.grd.Item(r, c)).Length > 0 Then Return "Valid name is expected for decision variable."
                 If Not IsProperVarName(CStr(Me.grd.Item(r, c))) Then Return "Variable Z, or that starts with spv_, slv_ or afv_ is reserved."
             Next
         Next
 
         'check for dups in Decision Var names
         Dim var_str As String
-        For r As Integer = ir To ss
-            For c As Integer = ic To j
+        For r As Integer = rl To ru
+            For c As Integer = cl To cu
                 var_str = CStr(Me.grd(r, c))
                 If IsDupVar(var_str, c) Then Return "Duplicate decision varaible name found."
             Next
         Next
         'All should be Singles their value>=0 if not then reshape the grid values
-        ir = nr3.r1
-        ss = nr3.r2
-        ic = nr3.c1
-        j = nr3.c2
+        rl = nr3.r1
+        ru = nr3.r2
+        cl = nr3.c1
+        cu = nr3.c2
 
         ' Every nonblank RHS that is not positive goes to ReshapeCNS: zero returns there
         ' unchanged, negative flips the row. Grid row r maps to constraint r - 3. cp is first
         ' brought up to the grid, as ReshapeCNS flips cp's coefficients, and the rebuild after it
         ' reads the flipped cells.
         Me.GridToObject()
-        For r As Integer = ir To ss
-            For c As Integer = ic To j
+        For r As Integer = rl To ru
+            For c As Integer = cl To cu
                 If CStr(Me.grd.Item(r, c)) <> "" Then
                     If Not Me.grd.Item(r, c) > 0 Then Me.ReshapeCNS(r - 3, Me.grd.Item(r, c))
                 End If
@@ -376,8 +376,8 @@ Partial Public Class FGrid
         'the number of rows and columns have been set
         Me.grd.Clear(ClearFlags.All)
         With Me.grd
-            Dim s1 As C1.Win.C1FlexGrid.CellStyle = .Styles.Add("myWhite")
-            Dim s2 As C1.Win.C1FlexGrid.CellStyle = .Styles.Add("myBlue")
+            Dim s1 As C1.Win.C1FlexGrid.CellStyle = .Styles.Add("myBlue")
+            Dim s2 As C1.Win.C1FlexGrid.CellStyle = .Styles.Add("myWhite")
             Dim s3 As C1.Win.C1FlexGrid.CellStyle = .Styles.Add("myYellow")
             s1.BackColor = Color.LightBlue
             s1.TextAlign = TextAlignEnum.LeftCenter
@@ -842,7 +842,7 @@ L0:
     Private Sub DeleteDV(ByVal var1 As String)
         'if a row is deleted then 
         ' if no of constr is one then even constr row is deleted
-        Dim i, j, k As Integer
+        Dim i, j As Integer
         For i = 0 To Me.cp.DecVars.Count - 1
             If Me.cp.DecVars(i).Vname = var1 Then
                 ' DecVars and OFCoeff are parallel lists, so the same index is removed from both.
@@ -856,7 +856,6 @@ L0:
             For j = 0 To Me.cp.CNS(i).CNSCF.Count - 1
                 If Me.cp.CNS(i).CNSCF(j).Vname = var1 Then
                     Me.cp.CNS(i).CNSCF.Remove(j)
-                    k = j
                     Exit For
                 End If
             Next
@@ -1041,9 +1040,9 @@ L0:
             tbr0(1).SinValA = 1
             tbr0(1).SinValM = 0
             ' Row 0 keeps a Big-M cost as two parts: SinValA (plain) and SinValM (multiple of M).
-            ' SinVal folds them with M taken as 10^6 so one comparison ranks both. Example: M-part
-            ' 1 and A-part -3 give 999997.
-            tbr0(1).SinVal = tbr0(1).SinValM * 10 ^ 6 + tbr0(1).SinValA
+            ' SinVal folds them with M taken as BM, 10^6, so one comparison ranks both. Example:
+            ' M-part 1 and A-part -3 give 999997.
+            tbr0(1).SinVal = tbr0(1).SinValM * BM + tbr0(1).SinValA
 
             tbr0(1).StrVal = "[" + Format(tbr0(1).SinValA, "0.####") + "]" + "{" + _
                     Format(tbr0(1).SinValM, "0.####") + "}"
@@ -1051,7 +1050,7 @@ L0:
             For k = 0 To ntcp_dv - 1
                 tbr0(2 + k).SinValA = -Me.cp.OFCoeff(k).CORVal
                 tbr0(2 + k).SinValM = 0
-                tbr0(2 + k).SinVal = tbr0(2 + k).SinValM * 10 ^ 6 + tbr0(2 + k).SinValA
+                tbr0(2 + k).SinVal = tbr0(2 + k).SinValM * BM + tbr0(2 + k).SinValA
 
                 tbr0(2 + k).StrVal = "[" + Format((tbr0(2 + k).SinValA), "#0.####") + "]" + "{" + _
                 Format(tbr0(2 + k).SinValM, "0.####") + "}"
@@ -1061,7 +1060,7 @@ L0:
         ElseIf Me.cp.Objective = "MINIMIZE" Then
             tbr0(1).SinValA = -1
             tbr0(1).SinValM = 0
-            tbr0(1).SinVal = tbr0(1).SinValM * 10 ^ 6 + tbr0(1).SinValA
+            tbr0(1).SinVal = tbr0(1).SinValM * BM + tbr0(1).SinValA
 
             tbr0(1).StrVal = "[" + Format(tbr0(1).SinValA, "0.####") + "]" + "{" + _
                      Format(tbr0(1).SinValM, "0.####") + "}"
@@ -1069,7 +1068,7 @@ L0:
             For k = 0 To ntcp_dv - 1
                 tbr0(2 + k).SinValA = Me.cp.OFCoeff(k).CORVal
                 tbr0(2 + k).SinValM = 0
-                tbr0(2 + k).SinVal = tbr0(2 + k).SinValM * 10 ^ 6 + tbr0(2 + k).SinValA
+                tbr0(2 + k).SinVal = tbr0(2 + k).SinValM * BM + tbr0(2 + k).SinValA
 
                 tbr0(2 + k).StrVal = "[" + Format((tbr0(2 + k).SinValA), "0.####") + "]" + "{" + _
                 Format(tbr0(2 + k).SinValM, "0.####") + "}"
@@ -1106,7 +1105,7 @@ L0:
                 tbrows(0).RowValues(rcol).SinValM = 1
                 tbrows(0).RowValues(rcol).SinValA = 0
                 tbrows(0).RowValues(rcol).SinVal = _
-                tbrows(0).RowValues(rcol).SinValM * 10 ^ 6 + tbrows(0).RowValues(rcol).SinValA
+                tbrows(0).RowValues(rcol).SinValM * BM + tbrows(0).RowValues(rcol).SinValA
                 'get index of the new ssurplus var
                 rcol = Me.GetVarIndex(tbasecol, "spv_" + (j + 1).ToString)
                 tbr(rcol).SinVal = -1
@@ -1114,7 +1113,7 @@ L0:
                 For ff = 1 To rg - 1 'index is same for all col entries from spec  is 0 to ncol-1
                     tbrows(0).RowValues(ff).SinValM = tbrows(0).RowValues(ff).SinValM - 1 * tbr(ff).SinVal
                     tbrows(0).RowValues(ff).SinVal = _
-                    tbrows(0).RowValues(ff).SinValM * 10 ^ 6 + tbrows(0).RowValues(ff).SinValA
+                    tbrows(0).RowValues(ff).SinValM * BM + tbrows(0).RowValues(ff).SinValA
 
                 Next
 
@@ -1127,7 +1126,7 @@ L0:
                 tbrows(0).RowValues(rcol).SinValM = 0
                 tbrows(0).RowValues(rcol).SinValA = 0
                 tbrows(0).RowValues(rcol).SinVal = _
-                tbrows(0).RowValues(rcol).SinValM * 10 ^ 6 + tbrows(0).RowValues(rcol).SinValA
+                tbrows(0).RowValues(rcol).SinValM * BM + tbrows(0).RowValues(rcol).SinValA
             ElseIf Me.cp.CNS(j).InEq = "=" Then
                 tbr(0).StrVal = "afv_" + (j + 1).ToString 'afv
                 'get index of the new afv var
@@ -1137,7 +1136,7 @@ L0:
                 tbrows(0).RowValues(rcol).SinValM = 1
                 tbrows(0).RowValues(rcol).SinValA = 0
                 tbrows(0).RowValues(rcol).SinVal = _
-                tbrows(0).RowValues(rcol).SinValM * 10 ^ 6 + tbrows(0).RowValues(rcol).SinValA
+                tbrows(0).RowValues(rcol).SinValM * BM + tbrows(0).RowValues(rcol).SinValA
 
                 Dim cc As Integer
 
@@ -1146,7 +1145,7 @@ L0:
                 For cc = 1 To rg - 1
                     tbrows(0).RowValues(cc).SinValM = tbrows(0).RowValues(cc).SinValM - 1 * tbr(cc).SinVal
                     tbrows(0).RowValues(cc).SinVal = _
-                    tbrows(0).RowValues(cc).SinValM * 10 ^ 6 + tbrows(0).RowValues(cc).SinValA
+                    tbrows(0).RowValues(cc).SinValM * BM + tbrows(0).RowValues(cc).SinValA
                 Next
             End If
             ' StrVal shows row 0 as [A]{M} with up to four decimals, e.g. [-3]{1}.
@@ -1227,7 +1226,7 @@ L0:
             Next
 
             For k = 2 To Me.nn_dv + Me.nn_spv + 1 + Me.nn_slv
-                If Not IsBasicVariable1(TabCnt.VarNames(k).StrVal) Then
+                If Not IsBasicVariable(TabCnt.VarNames(k).StrVal) Then
                     val = TabCnt.Rows(0).RowValues(k).SinVal
                     If Math.Abs(val) < 0.0001 Then val = 0
                     If val = 0 Then msgstr = "ALTERNATE SOLUTION" : Exit Sub
@@ -1329,7 +1328,7 @@ L0:
                         ' part's precision in a Single.
                         TabRv(k).RowValues(ei).SinValA = (TabCnt.Rows(k).RowValues(ei)).SinValA - (TabCnt.Rows(k).RowValues(piv_col)).SinValA * t_col(ei).SinVal
                         TabRv(k).RowValues(ei).SinValM = (TabCnt.Rows(k).RowValues(ei)).SinValM - (TabCnt.Rows(k).RowValues(piv_col)).SinValM * t_col(ei).SinVal
-                        TabRv(k).RowValues(ei).SinVal = TabRv(k).RowValues(ei).SinValM * 10 ^ 6 + TabRv(k).RowValues(ei).SinValA
+                        TabRv(k).RowValues(ei).SinVal = TabRv(k).RowValues(ei).SinValM * BM + TabRv(k).RowValues(ei).SinValA
 
                         TabRv(k).RowValues(ei).StrVal = "[" + Format((TabRv(k).RowValues(ei).SinValA), "0.####") + "]{" + Format(TabRv(k).RowValues(ei).SinValM, "0.####") + "}"
 
@@ -1387,8 +1386,7 @@ L0:
     ''' Tests column headers of the last table: True when varj heads a column from 2 to 1 + nn_dv +
     ''' nn_spv (decision or spv_ columns), otherwise the default False.
     ''' </summary>
-    Private Function IsBasicVariable(ByVal varj As String) As Boolean
-        'checks if variable is basic in the  last table and return true or false
+    Private Function IsDecisionOrSurplusVar(ByVal varj As String) As Boolean
         Dim k As Integer
         For k = 2 To 1 + Me.nn_dv + Me.nn_spv
             If Me.sol_tables((Me.sol_tables.Count - 1)).VarNames(k).StrVal = varj Then Return True
@@ -1398,7 +1396,7 @@ L0:
     ''' <summary>
     ''' Tests the basis: True when varj labels a constraint row (row 1 onward) of the last table.
     ''' </summary>
-    Private Function IsBasicVariable1(ByVal varj As String) As Boolean
+    Private Function IsBasicVariable(ByVal varj As String) As Boolean
         'checks if variable is basic in the  last table and return true or false
         Dim k, nr As Integer
         Dim nn As Integer = Me.sol_tables.Count
@@ -1433,7 +1431,7 @@ L0:
                 End If
             End If
 
-            If Me.IsBasicVariable(var_name) Then
+            If Me.IsDecisionOrSurplusVar(var_name) Then
                 'Arrive for LB and UB for the basic var
                 'Then determine the objective function range
                 Dim ub_ar As New System.Collections.ArrayList
@@ -1504,7 +1502,7 @@ L0:
             End If
             ' A decision variable outside the basis gets UBound equal to its row-0 value, with
             ' LBound left at Single.MinValue.
-            If Not (Me.IsBasicVariable1(var_name_nb)) Then
+            If Not (Me.IsBasicVariable(var_name_nb)) Then
                 Dim upperbd As Single = Single.MaxValue
                 Dim lowerbd As Single = Single.MinValue
                 upperbd = Me.sol_tables(nrow - 1).Rows(0).RowValues(k).SinVal
@@ -1574,12 +1572,12 @@ L0:
 
             ' rhs_col is the RHS index; piv_col is column rg + k, the xxv_ column of constraint k
             ' + 1.
-            Dim rhs_col As Object = ncol - Me.nn_cn - 1
-            Dim piv_col As Object = ncol - Me.nn_cn + k
+            Dim rhs_col As Integer = ncol - Me.nn_cn - 1
+            Dim piv_col As Integer = ncol - Me.nn_cn + k
             For ik As Integer = 0 To Me.nn_cn - 1
 
-                slack = Me.sol_tables(Me.sol_tables.Count - 1).Rows(ik + 1).RowValues(CInt(rhs_col)).SinVal
-                coef_val = Me.sol_tables(Me.sol_tables.Count - 1).Rows(ik + 1).RowValues(CInt(piv_col)).SinVal
+                slack = Me.sol_tables(Me.sol_tables.Count - 1).Rows(ik + 1).RowValues(rhs_col).SinVal
+                coef_val = Me.sol_tables(Me.sol_tables.Count - 1).Rows(ik + 1).RowValues(piv_col).SinVal
                 ' Each basis row gives -RHS / entry. Positive entries go to ub_arr, whose maximum
                 ' becomes lb; negative entries go to lb_arr, whose minimum becomes ub. Example:
                 ' RHS 4 and entry 2 give -2 as a lower candidate.
@@ -1666,7 +1664,6 @@ L0:
         frm_t.MdiParent = MLinpro.frm_main
 
         frm_t.nn_cn = Me.nn_cn
-        frm_t.stabs = New SimplexA.ColTables
         frm_t.stabs = sol_tables
         frm_t.obj = Me.cp.Objective
 
@@ -1999,14 +1996,14 @@ L0:
 
         'Loop thru and populate  variable values only if it is unique
         If (result_code1 = "UNIQUE SOLUTION" Or result_code1 = "ALTERNATE SOLUTION") AndAlso Me.sol_tables.Count > 0 Then
-            Dim p, k, nn_tbl, reslt_col, ii As Integer
+            Dim p, k, nn_tbl, reslt_col As Integer
             nn_tbl = Me.sol_tables.Count - 1
             For p = 0 To Me.nn_dv - 1
                 Me.cp.DecVars(p).CORVal = Me.FindValInTable(Me.cp.DecVars(p).Vname, nn_tbl)
             Next
             'obj val
 
-            reslt_col = Me.sol_tables(nn_tbl).Rows(ii).RowValues.Count - 1 - Me.nn_cn
+            reslt_col = Me.sol_tables(nn_tbl).Rows(0).RowValues.Count - 1 - Me.nn_cn
 
             ' For MINIMIZE the tableau maximizes -Z, so row 0's RHS is negated to report the
             ' minimum.
@@ -2091,7 +2088,7 @@ L0:
     ''' other signs are not counted.
     ''' </summary>
     Private Sub GetMvalues(ByRef xm1 As Integer, ByRef xm2 As Integer, ByRef xm3 As Integer)
-        Dim tmpc As New ColConstr
+        Dim tmpc As ColConstr
         tmpc = Me.cp.CNS
         xm1 = 0 'no of <=
         For k As Integer = tmpc.Count - 1 To 0 Step -1
@@ -2120,7 +2117,7 @@ L0:
     ''' not shift unvisited items, and each group ends up in reverse of its original order.
     ''' </summary>
     Private Sub RearrangeCNS()
-        Dim tmpc1, tmpc2 As New ColConstr
+        Dim tmpc1 As ColConstr, tmpc2 As New ColConstr
         tmpc1 = Me.cp.CNS
         For k As Integer = tmpc1.Count - 1 To 0 Step -1
 

@@ -20,7 +20,7 @@ Partial Public Class FSens
 
 
         Rng = grd1.GetCellRange(0, 0, grd1.Rows.Count - 1, grd1.Cols.Count - 1)
-        st = grd1.Styles.Add("xyz")
+        st = grd1.Styles.Add("LeftAlign")
         st.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
         Rng.Style = st
 

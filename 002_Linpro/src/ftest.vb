@@ -40,7 +40,7 @@ Partial Public Class Ftest
             row_per = i * irow_cnt
 
             crg = grd2.GetCellRange(row_per, 0)
-            cstyle = grd2.Styles.Add("abc")
+            cstyle = grd2.Styles.Add("StepHeader")
             cstyle.Font = New Font(grd2.Font, FontStyle.Bold)
             crg.Style = cstyle
             grd2.Item(0 + row_per, 0) = "Step: " + (i + 1).ToString + " / " + stab_count.ToString
@@ -82,13 +82,13 @@ Partial Public Class Ftest
 
         ' rgfull spans the whole grid, and grd2_BeforeEdit uses it to block editing.
         rgfull = Me.grd2.GetCellRange(0, 0, irow_cnt, icol_cnt)
-        cstyle = grd2.Styles.Add("xyz")
+        cstyle = grd2.Styles.Add("LeftAlign")
         cstyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
         rgfull.Style = cstyle
         ' Each step header keeps its bold style over the whole-grid style.
         For i = 0 To stab_count - 1
             crg = grd2.GetCellRange(i * (3 + stabs(0).Rows.Count), 0)
-            crg.Style = grd2.Styles.Add("abc")
+            crg.Style = grd2.Styles.Add("StepHeader")
         Next
     End Sub
 
@@ -127,7 +127,7 @@ Partial Public Class Ftest
         End If
 
         crg = grd2.GetCellRange(i * irow_cnt, 0)
-        cstyle = grd2.Styles.Add("abc")
+        cstyle = grd2.Styles.Add("StepHeader")
         cstyle.Font = New Font(grd2.Font, FontStyle.Bold)
         crg.Style = cstyle
 
@@ -158,7 +158,7 @@ Partial Public Class Ftest
         irow_cnt = grd2.Rows.Count - 1
         icol_cnt = grd2.Cols.Count - 1
         rgfull = Me.grd2.GetCellRange(0, 0, irow_cnt, icol_cnt)
-        fstyle = grd2.Styles.Add("xyz")
+        fstyle = grd2.Styles.Add("LeftAlign")
         fstyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
         rgfull.Style = fstyle
         ' The step header keeps its bold style over the whole-grid style.

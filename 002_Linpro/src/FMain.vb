@@ -49,7 +49,6 @@ Public Class FMain
         fg.MdiParent = Me
         fg.Text = DirDisplyName(data_file)
         fg.file_name = data_file
-        fg.cp = New CLinpro()
         fg.cp = cp
         ' 3. Populate the grid and data variables with the loaded data and display the data.
         fg.PopulateGridAndData()
@@ -128,7 +127,6 @@ err_in_func:
     Private Sub TestImportedData(ByVal mmline() As String, ByVal pp As Integer, ByRef msgstr As String, ByRef cp As CLinpro)
         On Error GoTo err_in_func
         Dim i, j, cols_count, noc As Integer
-        Dim cols_count_obj As Object
         Dim total_rows As Integer = pp 'contains the number of rows that is present in the imported data file
         If total_rows < 4 Then
             msgstr = "Insufficient number of data rows from the import file." & vbCrLf & "Minimum requirement of rows: objective, decision variable names, objective function coefficients and, at least one constraint."
@@ -168,8 +166,7 @@ err_in_func:
             msgstr = "Insufficient number of decision variables from the import file." & vbCrLf & "Minimum requirement: 2 decision variables. "
             Exit Sub
         End If
-        cols_count_obj = cols_count
-        For j = 0 To cols_count_obj - 1
+        For j = 0 To cols_count - 1
             num_tmp = (CType(gtmp(1, j), String).Trim).Substring(0, 1)
             first_chr_num = Asc(num_tmp)
             If Not ((first_chr_num > 64 And first_chr_num < 91) Or (first_chr_num > 96 And first_chr_num < 123)) Then
@@ -182,14 +179,14 @@ err_in_func:
             End If
         Next j
         'Checking the numeric character for objective coefficients
-        For j = 0 To cols_count_obj - 1
+        For j = 0 To cols_count - 1
             If Not IsNumeric(gtmp(2, j)) Then
                 msgstr = "Numeric values expected for objective function coefficients."
                 Exit Sub
             End If
         Next j
         ' Checking the numeric character for the RHS of constraints 
-        Dim total_constr As Object = total_rows - 3
+        Dim total_constr As Integer = total_rows - 3
         Dim cc As String
         Dim cc_op As String
         For i = 3 To total_rows - 1
@@ -204,7 +201,7 @@ err_in_func:
                 Exit Sub
             End If
             noc = 0 ' No of coefficints
-            For j = 0 To cols_count_obj - 1
+            For j = 0 To cols_count - 1
                 If Not IsNumeric(gtmp(i, j)) Then
                     If Not gtmp(i, j) = "" Then
                         If CType(gtmp(i, j), String).Trim.Length > 0 Then
@@ -229,7 +226,7 @@ err_in_func:
         'Populate the Decision Variables and the coefficients in objective function.
         Dim tdv As New ColVar
         Dim tofc As New ColVar
-        For j = 0 To cols_count_obj - 1
+        For j = 0 To cols_count - 1
             tdv.Add(New CVarCOR(CType(gtmp(1, j), String), -99))
             tofc.Add(New CVarCOR(CType(gtmp(1, j), String), CType(gtmp(2, j), Single)))
         Next j
@@ -239,12 +236,12 @@ err_in_func:
         Dim constrs As New ColConstr
         For i = 0 To total_constr - 1
             Dim tcv As New ColVar
-            For j = 0 To cols_count_obj - 1
+            For j = 0 To cols_count - 1
                 If IsNumeric(gtmp(i + 3, j)) Then
                     tcv.Add(New CVarCOR(CType(gtmp(1, j), String), CType(gtmp(i + 3, j), Single)))
                 End If
             Next j
-            constrs.Add(New CConstr(tcv, CType(gtmp(i + 3, cols_count_obj), String), gtmp(i + 3, cols_count_obj + 1), -99))
+            constrs.Add(New CConstr(tcv, CType(gtmp(i + 3, cols_count), String), gtmp(i + 3, cols_count + 1), -99))
         Next i
         cp.CNS = constrs
         msgstr = ""

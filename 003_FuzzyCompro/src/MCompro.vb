@@ -66,8 +66,8 @@ Friend Module MCompro
     End If
     ' Keeps a <= b by raising b to a, so a reversed result collapses to a single point.
     If fin_b < fin_a Then fin_b = fin_a
-    iat.a = CDbl(fin_a)
-    iat.b = CDbl(fin_b)
+    iat.a = fin_a
+    iat.b = fin_b
 
     Return (iat)
   End Function
@@ -103,8 +103,8 @@ Friend Module MCompro
     f1 = ZCHK(f1x)
     f2 = ZCHK(f2x)
 
-    iat.a = CDbl(f1.a / f2.b)
-    iat.b = CDbl(f1.b / f2.a)
+    iat.a = f1.a / f2.b
+    iat.b = f1.b / f2.a
 
     Return (ZCHK(iat))
   End Function
